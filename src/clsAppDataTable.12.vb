@@ -4,9 +4,6 @@ Partial Public Class clsAppDataTable
 
     Partial Public Class clsRowCompare
 
-        Private m_strCmpKeyArr(-1) As String
-        Private m_blnSortAscend(-1) As Boolean
-        Private m_blnNullLowest(-1) As Boolean
 
 #Region "  Public Create Array Function "
 

@@ -304,11 +304,11 @@ Partial Public Class clsAppDataTable
             Dim arrSubRowCp(-1) As clsAppDataTable.clsRowCompare
 
             If Not IsNothing(objFinMaiTable) Then
-                arrMaiRowCp = clsAppDataTable.clsRowCompare.createRowCompareArray(objFinMaiTable, stcMaiTable.m_strKeyField, Nothing)
+                arrMaiRowCp = clsAppDataTable.clsRowCompare.createRowCompareArray(objFinMaiTable, stcMaiTable.m_strKeyField)
             End If
 
             If Not IsNothing(objFinSubTable) Then
-                arrSubRowCp = clsAppDataTable.clsRowCompare.createRowCompareArray(objFinSubTable, stcSubTable.m_strKeyField, Nothing)
+                arrSubRowCp = clsAppDataTable.clsRowCompare.createRowCompareArray(objFinSubTable, stcSubTable.m_strKeyField)
             End If
 
             Dim intMaiRowIdx As Integer

@@ -43,7 +43,7 @@ Partial Public Class clsAppDataTable
                     Next
                 Else
                     For intRow = 0 To Me.Rows.Count - 1
-                        strValue(intRow) = m_strGetString(Me.Rows(intRow).Item(strColumnName), strDefault)
+                        strValue(intRow) = clsCmnObject.m_strGetString(Me.Rows(intRow).Item(strColumnName), strDefault)
                     Next
                 End If
             Else
@@ -102,7 +102,7 @@ Partial Public Class clsAppDataTable
                 Next
             Else
                 For intCnt = 0 To Me.Rows.Count - 1
-                    strValue(intCnt) = m_strGetString(Me.Rows(intCnt).Item(strColumnName), strDefault)
+                    strValue(intCnt) = clsCmnObject.m_strGetString(Me.Rows(intCnt).Item(strColumnName), strDefault)
                 Next
             End If
         Else
@@ -143,7 +143,7 @@ Partial Public Class clsAppDataTable
                 Next
             Else
                 For intCnt = 0 To Me.Rows.Count - 1
-                    strValue(intCnt) = m_strGetString(Me.Rows(intCnt).Item(strColumnName), strDefault)
+                    strValue(intCnt) = clsCmnObject.m_strGetString(Me.Rows(intCnt).Item(strColumnName), strDefault)
                 Next
             End If
         Else
@@ -293,7 +293,7 @@ Partial Public Class clsAppDataTable
                     Exit Try
                 End If
 
-                If getString_Trimming(objSetFlds.getAt(intCnt), "").Length > 0 Then
+                If clsCmnObject.getString_Trimming(objSetFlds.getAt(intCnt), "").Length > 0 Then
                     ' Values are paired with fields by index and stored without type conversion,
                     ' unlike record_add.
                     objRow.Item(objSetFlds.getAt(intCnt)) = objSetVals.getAt(intCnt)
@@ -498,20 +498,20 @@ Partial Public Class clsAppDataTable
                     Select Case True
                         Case Me.Columns(field_name(intI)).DataType Is DataType_date_time
 
-                            strTmp = m_strGetDateFormat(field_vals(intI), "yyyy/MM/dd HH:mm:ss", "")
+                            strTmp = clsCmnObject.m_strGetDateFormat(field_vals(intI), "yyyy/MM/dd HH:mm:ss", "")
                             If strTmp.Length = 0 Then
                                 objTmp = System.DBNull.Value
                             Else
                                 objTmp = strTmp
                             End If
                         Case Me.Columns(field_name(intI)).DataType Is DataType_double
-                            objTmp = getDouble(field_vals(intI), 0)
+                            objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
                         Case Me.Columns(field_name(intI)).DataType Is DataType_integer
-                            objTmp = getInteger(field_vals(intI), 0)
+                            objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                         Case Me.Columns(field_name(intI)).DataType Is DataType_smallint
-                            objTmp = getInteger(field_vals(intI), 0)
+                            objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                         Case Me.Columns(field_name(intI)).DataType Is DataType_string
-                            objTmp = m_strGetString(field_vals(intI), "")
+                            objTmp = clsCmnObject.m_strGetString(field_vals(intI), "")
                         Case Else
                             objTmp = field_vals(intI)
                     End Select
@@ -555,7 +555,7 @@ Partial Public Class clsAppDataTable
 
                         ' Date values are stored as text in the form "yyyy/MM/dd HH:mm:ss". A
                         ' value that gives an empty result is stored as DBNull instead.
-                        strTmp = m_strGetDateFormat(field_vals(intI), "yyyy/MM/dd HH:mm:ss", "")
+                        strTmp = clsCmnObject.m_strGetDateFormat(field_vals(intI), "yyyy/MM/dd HH:mm:ss", "")
                         If strTmp.Length = 0 Then
                             objTmp = System.DBNull.Value
                         Else
@@ -563,17 +563,17 @@ Partial Public Class clsAppDataTable
                         End If
                     Case Me.Columns(field_name(intI)).DataType Is DataType_double
                         ' A value that cannot be read as a number is stored as 0, not as DBNull.
-                        objTmp = getDouble(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
                     ' Decimal columns are converted through getDouble here. makeRecord has no such
                     ' case and stores the raw value.
                     Case Me.Columns(field_name(intI)).DataType Is DataType_decimal
-                        objTmp = getDouble(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
                     Case Me.Columns(field_name(intI)).DataType Is DataType_integer
-                        objTmp = getInteger(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                     Case Me.Columns(field_name(intI)).DataType Is DataType_smallint
-                        objTmp = getInteger(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                     Case Me.Columns(field_name(intI)).DataType Is DataType_string
-                        objTmp = m_strGetString(field_vals(intI), "")
+                        objTmp = clsCmnObject.m_strGetString(field_vals(intI), "")
                     Case Else
                         objTmp = field_vals(intI)
                 End Select

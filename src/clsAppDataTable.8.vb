@@ -677,15 +677,15 @@ Partial Public Class clsAppDataTable
 
             '   create the main row comparing structure
             If IsNothing(objMaiComp) = True Then
-                objMaiRowComp = clsRowCompare.createRowCompareArray(objMaiTbl, Nothing)
+                objMaiRowComp = clsRowCompare.createRowCompareArray(objMaiTbl)
             Else
-                objMaiRowComp = clsRowCompare.createRowCompareArray(objMaiTbl, objMaiComp, Nothing)
+                objMaiRowComp = clsRowCompare.createRowCompareArray(objMaiTbl, objMaiComp)
             End If
 
             If IsNothing(objSubComp) = True Then
-                objSubRowComp = clsRowCompare.createRowCompareArray(objSubTblBin, Nothing)
+                objSubRowComp = clsRowCompare.createRowCompareArray(objSubTblBin)
             Else
-                objSubRowComp = clsRowCompare.createRowCompareArray(objSubTblBin, objSubComp, Nothing)
+                objSubRowComp = clsRowCompare.createRowCompareArray(objSubTblBin, objSubComp)
             End If
 
             '   create all existing records in the main table
@@ -757,7 +757,7 @@ Partial Public Class clsAppDataTable
             Me.execSort(Nothing, False)
             ' The execSort call just above sorts this table first so equal rows sit next to each
             ' other. The loop below compares each row only with the last one kept.
-            Dim objFldKeys() As clsRowCompare = clsRowCompare.createRowCompareArray(Me, Nothing)
+            Dim objFldKeys() As clsRowCompare = clsRowCompare.createRowCompareArray(Me)
 
             '   go through the table and find number of unique rows
             Dim objUniqueRow() As DataRow = New DataRow(Me.Rows.Count - 1) {}
@@ -824,16 +824,16 @@ Partial Public Class clsAppDataTable
         If IsNothing(strMaiComp) = True Then
             ' Only the copy of the sub table is made unique. This table keeps its duplicates, so
             ' matching main rows can repeat in the result.
-            objMaiRowComp = clsRowCompare.createRowCompareArray(objMain, Nothing)
+            objMaiRowComp = clsRowCompare.createRowCompareArray(objMain)
         Else
-            objMaiRowComp = clsRowCompare.createRowCompareArray(objMain, strMaiComp, Nothing)
+            objMaiRowComp = clsRowCompare.createRowCompareArray(objMain, strMaiComp)
         End If
 
         '   create the incoming row comparing structure
         If IsNothing(strSubComp) = True Then
-            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl, Nothing)
+            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl)
         Else
-            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl, strSubComp, Nothing)
+            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl, strSubComp)
         End If
 
         '   create the same component

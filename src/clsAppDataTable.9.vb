@@ -183,7 +183,7 @@ Partial Public Class clsAppDataTable
             drSubRow = New clsAppDataTable.clsRowCompare() {}
 
 
-            Dim strFields() As String
+            Dim strFields As String
 
             If Not IsNothing(dtMaiTableKeys) Then
 
@@ -654,7 +654,7 @@ Partial Public Class clsAppDataTable
             drSubRow = New clsAppDataTable.clsRowCompare() {}
 
 
-            Dim strFields() As String
+            Dim strFields As String
 
             If Not IsNothing(dtMaiTableKeys) Then
 
@@ -875,7 +875,7 @@ Partial Public Class clsAppDataTable
     ''' <param name="objErrMsg"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function getSubDataRows(ByVal objCndField As clsObjectArray, _
+    Public Overloads Function getSubDataRows(ByVal objCndField As clsObjectArray, _
                                   ByVal objCndValue As clsObjectArray, _
                                   ByVal strAddWhereSQL As String, _
                                   ByVal blnSkipNull As Boolean, _
@@ -962,7 +962,7 @@ Partial Public Class clsAppDataTable
     ''' Copies the rows matching strFilter, written in DataTable.Select expression syntax, into a
     ''' clone of this table. An invalid filter returns the empty clone instead of throwing.
     ''' </summary>
-    Public Function getSubDataRows(ByVal strFilter As String, _
+    Public Overloads Function getSubDataRows(ByVal strFilter As String, _
                                   ByVal strNewTableName As String, _
                                   ByVal blnMakeUnique As Boolean _
                                  ) As clsAppDataTable
@@ -1116,7 +1116,7 @@ Partial Public Class clsAppDataTable
                     ReDim getDataRows(intRowCount - 1)
 
                     For intIdx = 0 To intRowCount - 1
-                        getDataRows(intIdx) = drSel(intIdx + intStartRow)
+                        getDataRows.SetValue(drSel(intIdx + intStartRow), intIdx)
                     Next
 
                 End If

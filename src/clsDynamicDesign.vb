@@ -5,7 +5,7 @@ Partial Public Class clsDynamicDesign
 
     Private Const CS_CLASS_NAME As String = "clsDynamicDesign"
 
-    Private m_objComponent As New ComponentModel.Component
+    Private m_objComponent As New System.ComponentModel.Component
     Private m_blnDisposed As Boolean = False
     Private m_blnClearedMembers As Boolean = False
 
@@ -13,6 +13,16 @@ Partial Public Class clsDynamicDesign
     Private m_stcImgGrid As STC_IMG_GRID
 
     Private Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' Lays out controls in objCntn on a grid that keeps the given margins from its edges.
+    ''' </summary>
+    Public Sub New(objCntn As Control, intDistLeft As Integer, intDistTopm As Integer, intDistRigh As Integer, intDistBott As Integer)
+
+        m_objCntn = objCntn
+        m_stcImgGrid = New STC_IMG_GRID(objCntn, intDistLeft, intDistTopm, intDistRigh, intDistBott)
 
     End Sub
 
@@ -109,6 +119,33 @@ Partial Public Class clsDynamicDesign
         Public Sub m_createImgGrid(intRowCnt As Integer, intColCnt As Integer, Optional intVSpace As Integer = 0, Optional intHSpace As Integer = 0)
 
             Call m_createImgCell(intRowCnt, intColCnt, intVSpace, intHSpace)
+
+        End Sub
+
+        ''' <summary>
+        ''' Splits the grid area into intRowCnt x intColCnt cells of equal size, with intVSpace
+        ''' between the rows and intHSpace between the columns.
+        ''' </summary>
+        Private Sub m_createImgCell(intRowCnt As Integer, intColCnt As Integer, intVSpace As Integer, intHSpace As Integer)
+
+            Dim dblCellWidt As Double = (m_dblWidt - intHSpace * (intColCnt - 1)) / intColCnt
+            Dim dblCellHeig As Double = (m_dblHeig - intVSpace * (intRowCnt - 1)) / intRowCnt
+            Dim intIdxRow As Integer
+            Dim intIdxCol As Integer
+
+            ReDim m_stcImgCell(intRowCnt - 1, intColCnt - 1)
+
+            For intIdxRow = 0 To intRowCnt - 1
+                For intIdxCol = 0 To intColCnt - 1
+                    m_stcImgCell(intIdxRow, intIdxCol) = New STC_IMG_CELL(Nothing)
+                    m_stcImgCell(intIdxRow, intIdxCol).m_dblLeft = m_dblLeft + intIdxCol * (dblCellWidt + intHSpace)
+                    m_stcImgCell(intIdxRow, intIdxCol).m_dblTopm = m_dblTopm + intIdxRow * (dblCellHeig + intVSpace)
+                    m_stcImgCell(intIdxRow, intIdxCol).m_dblRigh = m_stcImgCell(intIdxRow, intIdxCol).m_dblLeft + dblCellWidt
+                    m_stcImgCell(intIdxRow, intIdxCol).m_dblBott = m_stcImgCell(intIdxRow, intIdxCol).m_dblTopm + dblCellHeig
+                    m_stcImgCell(intIdxRow, intIdxCol).m_intWidt = Int(m_stcImgCell(intIdxRow, intIdxCol).m_dblRigh - m_stcImgCell(intIdxRow, intIdxCol).m_dblLeft)
+                    m_stcImgCell(intIdxRow, intIdxCol).m_intHeig = Int(m_stcImgCell(intIdxRow, intIdxCol).m_dblBott - m_stcImgCell(intIdxRow, intIdxCol).m_dblTopm)
+                Next
+            Next
 
         End Sub
 

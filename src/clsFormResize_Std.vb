@@ -295,6 +295,16 @@ Public Class clsFormResize_Std
     End Sub
 
 
+    ''' <summary>
+    ''' Records the laid-out form as the baseline for resizing and starts following its size.
+    ''' </summary>
+    Public Sub m_setFormSize_Initial()
+        m_stcControlResize_Initial = New STC_CONTROL_RESIZE(m_objForm)
+        m_stcControlResize_Dynamic = m_stcControlResize_Initial
+        m_restoreFormSize_Initial()
+    End Sub
+
+
     Public Sub m_restoreFormSize_Initial()
         Me.m_blnAllow_ResizeControls = True
 

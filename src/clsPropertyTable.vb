@@ -140,25 +140,25 @@ Public Class clsPropertyTable
       If IsNothing(m_objDataTbl_BodyPrice) = False Then
         With m_objDataTbl_BodyPrice
           ' The fallback passed here is 0, not the starting value declared in clsVCPComm.
-          clsVCPComm.m_intBodyPriceMin_Pro = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("ProRegi_Min"), intDefault:=0)
-          clsVCPComm.m_intBodyPriceMax_Pro = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("ProRegi_Max"), intDefault:=0)
-          clsVCPComm.m_intBodyPriceMin_Sha = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("ShaRegi_Min"), intDefault:=0)
-          clsVCPComm.m_intBodyPriceMax_Sha = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("ShaRegi_Max"), intDefault:=0)
+          clsVCPComm.m_intBodyPriceMin_Pro = clsCmnObject.m_intGetInteger(.Rows(0).Item("ProRegi_Min"), 0)
+          clsVCPComm.m_intBodyPriceMax_Pro = clsCmnObject.m_intGetInteger(.Rows(0).Item("ProRegi_Max"), 0)
+          clsVCPComm.m_intBodyPriceMin_Sha = clsCmnObject.m_intGetInteger(.Rows(0).Item("ShaRegi_Min"), 0)
+          clsVCPComm.m_intBodyPriceMax_Sha = clsCmnObject.m_intGetInteger(.Rows(0).Item("ShaRegi_Max"), 0)
         End With
       End If
       'ConsumptionTax
       If IsNothing(m_objDataTbl_ConsumTax) = False Then
         With m_objDataTbl_ConsumTax
-          clsVCPComm.m_dblConsuTax_Rate = clsCmnObject.m_dblGetDouble(vntValue:=.Rows(0).Item("TaxRate"), dblDefault:=0)
+          clsVCPComm.m_dblConsuTax_Rate = clsCmnObject.m_dblGetDouble(.Rows(0).Item("TaxRate"), 0)
         End With
       End If
       'VectorCommission
       If IsNothing(m_objDataTbl_VectorCom) = False Then
         With m_objDataTbl_VectorCom
-          clsVCPComm.m_dblCommRate_Pro = clsCmnObject.m_dblGetDouble(vntValue:=.Rows(0).Item("CommRate_Pro"), dblDefault:=0)
-          clsVCPComm.m_dblCommRate_Sha = clsCmnObject.m_dblGetDouble(vntValue:=.Rows(0).Item("CommRate_Sha"), dblDefault:=0)
-          clsVCPComm.m_intCommAdd_Pro = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("CommAdd_Pro"), intDefault:=0)
-          clsVCPComm.m_intCommAdd_Sha = clsCmnObject.m_intGetInteger(vntValue:=.Rows(0).Item("CommAdd_Sha"), intDefault:=0)
+          clsVCPComm.m_dblCommRate_Pro = clsCmnObject.m_dblGetDouble(.Rows(0).Item("CommRate_Pro"), 0)
+          clsVCPComm.m_dblCommRate_Sha = clsCmnObject.m_dblGetDouble(.Rows(0).Item("CommRate_Sha"), 0)
+          clsVCPComm.m_intCommAdd_Pro = clsCmnObject.m_intGetInteger(.Rows(0).Item("CommAdd_Pro"), 0)
+          clsVCPComm.m_intCommAdd_Sha = clsCmnObject.m_intGetInteger(.Rows(0).Item("CommAdd_Sha"), 0)
         End With
       End If
       'BankTransfer
@@ -168,19 +168,19 @@ Public Class clsPropertyTable
           ' ignored. A repeated rank lets the later row win, and a rank with no row keeps its
           ' current band.
           For intRow As Integer = 0 To .Rows.Count - 1
-            Select Case clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("Rank"), intDefault:=0)
+            Select Case clsCmnObject.m_intGetInteger(.Rows(intRow).Item("Rank"), 0)
               Case 1
-                clsVCPComm.m_intBnkAmoun1_Fr = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_Fr"), intDefault:=0)
-                clsVCPComm.m_intBnkAmoun1_To = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_To"), intDefault:=0)
-                clsVCPComm.m_intBnkTrans1 = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkTrans"), intDefault:=0)
+                clsVCPComm.m_intBnkAmoun1_Fr = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_Fr"), 0)
+                clsVCPComm.m_intBnkAmoun1_To = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_To"), 0)
+                clsVCPComm.m_intBnkTrans1 = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkTrans"), 0)
               Case 2
-                clsVCPComm.m_intBnkAmoun2_Fr = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_Fr"), intDefault:=0)
-                clsVCPComm.m_intBnkAmoun2_To = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_To"), intDefault:=0)
-                clsVCPComm.m_intBnkTrans2 = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkTrans"), intDefault:=0)
+                clsVCPComm.m_intBnkAmoun2_Fr = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_Fr"), 0)
+                clsVCPComm.m_intBnkAmoun2_To = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_To"), 0)
+                clsVCPComm.m_intBnkTrans2 = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkTrans"), 0)
               Case 3
-                clsVCPComm.m_intBnkAmoun3_Fr = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_Fr"), intDefault:=0)
-                clsVCPComm.m_intBnkAmoun3_To = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkAmoun_To"), intDefault:=0)
-                clsVCPComm.m_intBnkTrans3 = clsCmnObject.m_intGetInteger(vntValue:=.Rows(intRow).Item("BnkTrans"), intDefault:=0)
+                clsVCPComm.m_intBnkAmoun3_Fr = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_Fr"), 0)
+                clsVCPComm.m_intBnkAmoun3_To = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkAmoun_To"), 0)
+                clsVCPComm.m_intBnkTrans3 = clsCmnObject.m_intGetInteger(.Rows(intRow).Item("BnkTrans"), 0)
             End Select
           Next
         End With
@@ -191,8 +191,8 @@ Public Class clsPropertyTable
       m_strMsg = ""
       m_strMsg &= "Exception"
       m_strMsg &= objExcept.Message & " " & vbCrLf
-      m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:=CS_PROCEDURE_NAME, strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-      m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="例外が発生しました", strTitle:="ＯＫボタンを押して下さい")
+      m_objErrMsg.m_addMsg(m_strMsg, CS_PROCEDURE_NAME, CS_PROCEDURE_NAME, CS_CLASS_NAME)
+      m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "例外が発生しました", "ＯＫボタンを押して下さい")
 
     End Try
   End Function
@@ -231,7 +231,7 @@ Public Class clsPropertyTable
         .m_subClear()
         .m_subAdd(clsVCPComm.constVal_Zero, objColNames.Length)
       End With
-      m_objDataTbl_BodyPrice = m_objDataSet.m_objCreateDataTableSchema(strTblNm:=clsVCPComm.m_strTbl_BodyPrice, objColNames:=objColNames, objColTypes:=objColTypes, objColDefVals:=objColDefVals, objErrMsg:=m_objErrMsg)
+      m_objDataTbl_BodyPrice = m_objDataSet.m_objCreateDataTableSchema(clsVCPComm.m_strTbl_BodyPrice, objColNames, objColTypes, objColDefVals, m_objErrMsg)
 
       'ConsumptionTax
       With objColNames
@@ -246,7 +246,7 @@ Public Class clsPropertyTable
         .m_subClear()
         .m_subAdd(clsVCPComm.constVal_Zero, objColNames.Length)
       End With
-      m_objDataTbl_ConsumTax = m_objDataSet.m_objCreateDataTableSchema(strTblNm:=clsVCPComm.m_strTbl_ConsuTax, objColNames:=objColNames, objColTypes:=objColTypes, objColDefVals:=objColDefVals, objErrMsg:=m_objErrMsg)
+      m_objDataTbl_ConsumTax = m_objDataSet.m_objCreateDataTableSchema(clsVCPComm.m_strTbl_ConsuTax, objColNames, objColTypes, objColDefVals, m_objErrMsg)
 
       'VectorCommission
       With objColNames
@@ -267,7 +267,7 @@ Public Class clsPropertyTable
         .m_subClear()
         .m_subAdd(clsVCPComm.constVal_Zero, objColNames.Length)
       End With
-      m_objDataTbl_VectorCom = m_objDataSet.m_objCreateDataTableSchema(strTblNm:=clsVCPComm.m_strTbl_VectComm, objColNames:=objColNames, objColTypes:=objColTypes, objColDefVals:=objColDefVals, objErrMsg:=m_objErrMsg)
+      m_objDataTbl_VectorCom = m_objDataSet.m_objCreateDataTableSchema(clsVCPComm.m_strTbl_VectComm, objColNames, objColTypes, objColDefVals, m_objErrMsg)
 
       'BankTransfer
       With objColNames
@@ -285,15 +285,15 @@ Public Class clsPropertyTable
         .m_subClear()
         .m_subAdd(clsVCPComm.constVal_Zero, objColNames.Length)
       End With
-      m_objDataTbl_BankTrans = m_objDataSet.m_objCreateDataTableSchema(strTblNm:=clsVCPComm.m_strTbl_BankTrans, objColNames:=objColNames, objColTypes:=objColTypes, objColDefVals:=objColDefVals, objErrMsg:=m_objErrMsg)
+      m_objDataTbl_BankTrans = m_objDataSet.m_objCreateDataTableSchema(clsVCPComm.m_strTbl_BankTrans, objColNames, objColTypes, objColDefVals, m_objErrMsg)
 
       m_blnCreatePropertyTableSchema = True
     Catch objExcept As Exception
       m_strMsg = ""
       m_strMsg &= "Exception"
       m_strMsg &= objExcept.Message & " " & vbCrLf
-      m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:=CS_PROCEDURE_NAME, strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-      m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="例外が発生しました", strTitle:="ＯＫボタンを押して下さい")
+      m_objErrMsg.m_addMsg(m_strMsg, CS_PROCEDURE_NAME, CS_PROCEDURE_NAME, CS_CLASS_NAME)
+      m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "例外が発生しました", "ＯＫボタンを押して下さい")
     End Try
   End Function
 
@@ -322,7 +322,7 @@ Public Class clsPropertyTable
       '----------------------------------------------------------------------
       '   XMLファイル読み込み
       '----------------------------------------------------------------------
-      If m_objDataSet.m_blnReadXML(strFileNameAndPath:=m_strXMLFilePath) = False Then
+      If m_objDataSet.m_blnReadXML(m_strXMLFilePath) = False Then
         m_blnReadXML = True
         GoTo Finish
       End If
@@ -331,22 +331,22 @@ Public Class clsPropertyTable
       'XMLファイル読み込み完了後の処理(各データテーブル代入)
       '----------------------------------------------------------------------
       'BodyPrice
-      m_objDataTbl_BodyPrice = m_objDataSet.m_objGetExistingDataTable(strTblNm:=clsVCPComm.m_strTbl_BodyPrice)
+      m_objDataTbl_BodyPrice = m_objDataSet.m_objGetExistingDataTable(clsVCPComm.m_strTbl_BodyPrice)
       If IsNothing(m_objDataTbl_BodyPrice) = True Then
         m_strMsg &= clsVCPComm.m_strTbl_BodyPrice & "ﾃｰﾌﾞﾙがありません" & vbCrLf
       End If
       'ConsumptionTax
-      m_objDataTbl_ConsumTax = m_objDataSet.m_objGetExistingDataTable(strTblNm:=clsVCPComm.m_strTbl_ConsuTax)
+      m_objDataTbl_ConsumTax = m_objDataSet.m_objGetExistingDataTable(clsVCPComm.m_strTbl_ConsuTax)
       If IsNothing(m_objDataTbl_ConsumTax) = True Then
         m_strMsg &= clsVCPComm.m_strTbl_ConsuTax & "ﾃｰﾌﾞﾙがありません" & vbCrLf
       End If
       'VectorCommission
-      m_objDataTbl_VectorCom = m_objDataSet.m_objGetExistingDataTable(strTblNm:=clsVCPComm.m_strTbl_VectComm)
+      m_objDataTbl_VectorCom = m_objDataSet.m_objGetExistingDataTable(clsVCPComm.m_strTbl_VectComm)
       If IsNothing(m_objDataTbl_VectorCom) = True Then
         m_strMsg &= clsVCPComm.m_strTbl_VectComm & "ﾃｰﾌﾞﾙがありません" & vbCrLf
       End If
       'BankTransfer
-      m_objDataTbl_BankTrans = m_objDataSet.m_objGetExistingDataTable(strTblNm:=clsVCPComm.m_strTbl_BankTrans)
+      m_objDataTbl_BankTrans = m_objDataSet.m_objGetExistingDataTable(clsVCPComm.m_strTbl_BankTrans)
       If IsNothing(m_objDataTbl_BankTrans) = True Then
         m_strMsg &= clsVCPComm.m_strTbl_BankTrans & "ﾃｰﾌﾞﾙがありません" & vbCrLf
       End If
@@ -374,14 +374,14 @@ Public Class clsPropertyTable
       m_strMsg = ""
       m_strMsg &= "Exception"
       m_strMsg &= objExcept.Message & " " & vbCrLf
-      m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:=CS_PROCEDURE_NAME, strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-      m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="例外が発生しました", strTitle:="ＯＫボタンを押して下さい")
+      m_objErrMsg.m_addMsg(m_strMsg, CS_PROCEDURE_NAME, CS_PROCEDURE_NAME, CS_CLASS_NAME)
+      m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "例外が発生しました", "ＯＫボタンを押して下さい")
     Finally
       '終了処理を表示
       If m_blnReadXML = False AndAlso _
          blnResult = False Then
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="", strLocation:="", strClass:="")
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="一部のﾃﾞｰﾀがありません。規定値で処理します。", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "", "", "")
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "一部のﾃﾞｰﾀがありません。規定値で処理します。", "ＯＫボタンを押して下さい")
       End If
     End Try
 
@@ -416,8 +416,8 @@ Finish:
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_blnCreatePropertyTableSchema()", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_blnCreatePropertyTableSchema()", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
 
@@ -439,13 +439,13 @@ Finish:
         .m_subAdd(clsVCPComm.m_intBodyPriceMax_Sha)
       End With
 
-      If Me.m_objDataTbl_BodyPrice.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_BodyPrice.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_BodyPrice.m_blnInsert_DataRow()", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_BodyPrice.m_blnInsert_DataRow()", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
 
@@ -459,13 +459,13 @@ Finish:
         .m_subAdd(clsVCPComm.m_dblConsuTax_Rate)
       End With
 
-      If Me.m_objDataTbl_ConsumTax.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_ConsumTax.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_ConsumTax.m_blnInsert_DataRow()", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_ConsumTax.m_blnInsert_DataRow()", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
 
@@ -485,13 +485,13 @@ Finish:
         .m_subAdd(clsVCPComm.m_intCommAdd_Sha)
       End With
 
-      If Me.m_objDataTbl_VectorCom.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_VectorCom.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_VectorCom.m_blnInsert_DataRow()", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_VectorCom.m_blnInsert_DataRow()", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
 
@@ -515,13 +515,13 @@ Finish:
         .m_subAdd(clsVCPComm.m_intBnkAmoun1_To)
         .m_subAdd(clsVCPComm.m_intBnkTrans1)
       End With
-      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 1)", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 1)", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
       '2
@@ -532,13 +532,13 @@ Finish:
         .m_subAdd(clsVCPComm.m_intBnkAmoun2_To)
         .m_subAdd(clsVCPComm.m_intBnkTrans2)
       End With
-      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 2)", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 2)", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
       '3
@@ -549,20 +549,20 @@ Finish:
         .m_subAdd(clsVCPComm.m_intBnkAmoun3_To)
         .m_subAdd(clsVCPComm.m_intBnkTrans3)
       End With
-      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames:=objColNames, _
-                                                       objColValues:=objColValues, objErrMsg:=m_objErrMsg) = False Then
+      If Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(objColNames, _
+                                                       objColValues, m_objErrMsg) = False Then
         '失敗した場合
         m_strMsg = ""
         m_strMsg &= "Returned error"
-        m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:="Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 3)", strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-        m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="エラーが発生しました", strTitle:="ＯＫボタンを押して下さい")
+        m_objErrMsg.m_addMsg(m_strMsg, "Me.m_objDataTbl_BankTrans.m_blnInsert_DataRow(Rank = 3)", CS_PROCEDURE_NAME, CS_CLASS_NAME)
+        m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "エラーが発生しました", "ＯＫボタンを押して下さい")
         GoTo Finish
       End If
 
       '----------------------------------------------------------------------
       '   XMLファイル書き込み
       '----------------------------------------------------------------------
-      If m_objDataSet.m_blnWriteXML(strFileNameAndPath:=m_strXMLFilePath) = False Then
+      If m_objDataSet.m_blnWriteXML(m_strXMLFilePath) = False Then
         GoTo Finish
       End If
 
@@ -574,8 +574,8 @@ Finish:
       m_strMsg = ""
       m_strMsg &= "Exception"
       m_strMsg &= objExcept.Message & " " & vbCrLf
-      m_objErrMsg.m_addMsg(strErrValue:=m_strMsg, strMethod:=CS_PROCEDURE_NAME, strLocation:=CS_PROCEDURE_NAME, strClass:=CS_CLASS_NAME)
-      m_objErrMsg.m_showDialog(mbox:=MessageBoxButtons.OK, strClass:=CS_CLASS_NAME, strMsg:="例外が発生しました", strTitle:="ＯＫボタンを押して下さい")
+      m_objErrMsg.m_addMsg(m_strMsg, CS_PROCEDURE_NAME, CS_PROCEDURE_NAME, CS_CLASS_NAME)
+      m_objErrMsg.m_showDialog(MessageBoxButtons.OK, CS_CLASS_NAME, "例外が発生しました", "ＯＫボタンを押して下さい")
     End Try
 
 Finish:

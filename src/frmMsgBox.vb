@@ -19,6 +19,34 @@ Partial Public Class frmMsgBox
     Public m_intBtnInset As Integer
     Private m_objResize As clsFormResize_Std
     '################################################################################
+    '機能	：コンストラクタ
+    '引数	：なし
+    '戻り値	：なし
+    '機能説明	：デザイナのコントロールを公開フィールドに結び付ける
+    '備考	：なし
+    '################################################################################
+    Public Sub New()
+        InitializeComponent()
+        m_pnlButton = pnlButton
+        m_pnlErrMsg = pnlErrMsg
+        m_pnlMsgPrmpt = pnlMsgPrmpt
+        m_pnlMsgTitle = pnlMsgTitle
+        m_lblMsgPrmpt = lblMsgPrmpt
+        m_lblMsgTitle = lblMsgTitle
+        m_txtErrMsg = txtErrMsg
+        m_txtHidden = txtHidden
+        m_ButtonCANCEL = btnButtonCANCEL
+        m_ButtonNO = btnButtonNO
+        m_ButtonOK = btnButtonOK
+        m_ButtonRETRY = btnButtonRETRY
+        m_ButtonYES = btnButtonYES
+        m_pnlCopy = pnlCopy
+        m_btnCopy = btnCopy
+        m_btnSize = btnButtonOK.Size
+        m_intBtnInset = btnButtonCANCEL.Left - btnButtonNO.Right
+        subInitControls()
+    End Sub
+    '################################################################################
     '機能	：フォームロード
     '引数	：sender        オブジェクト
     '    ：e             イベント
@@ -157,6 +185,14 @@ Partial Public Class frmMsgBox
 
         Protected Sub New()
             m_evtForm = Nothing
+        End Sub
+
+        Public Sub New(ByVal objForm As Form, ByVal blnRun_OnResizeEnd As Boolean)
+            m_objForm = objForm
+            m_stcControlInit = New STC_CONTROL_INIT(objForm)
+            m_blnRun_OnResizeEnd = blnRun_OnResizeEnd
+            m_blnAllow_ResizeControls = True
+            m_evtForm = objForm
         End Sub
 
         Public Sub stopResizable()
