@@ -694,12 +694,13 @@ LABEL_CALC_NORM_END:
         Dim objConsuTax As New clsAppDouble
 
         If radShareRegi.Checked = True Then
-            objConsuTax = objBodyPrice * clsVCPComm.m_dblCommRate_Sha
+            objConsuTax = objBodyPrice * clsVCPComm.m_dblCommRate_Sha + clsVCPComm.m_intCommAdd_Sha
         ElseIf radProRegi.Checked = True Then
-            ' Professional registration adds a flat 100 to the rate-based commission before
-            ' rounding. For example, 1200 at 25% gives 300 + 100 = 400. If neither registration
-            ' type is checked, the new clsAppDouble is rounded and returned without either charge.
-            objConsuTax = objBodyPrice * clsVCPComm.m_dblCommRate_Pro + 100
+            ' Each registration type adds its commission add-on (m_intCommAdd_Pro, 100 by default;
+            ' m_intCommAdd_Sha, 0 by default) to the rate-based commission before rounding. For
+            ' example, 1200 at 25% gives 300 + 100 = 400. If neither registration type is checked,
+            ' the new clsAppDouble is rounded and returned without either charge.
+            objConsuTax = objBodyPrice * clsVCPComm.m_dblCommRate_Pro + clsVCPComm.m_intCommAdd_Pro
         End If
         Return objConsuTax.m_objRound45(0)
 
