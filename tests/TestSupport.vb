@@ -20,6 +20,13 @@ Public Module TestSupport
         Return objForm
     End Function
 
+    ''' <summary>Clicks a link label as the user does.</summary>
+    Public Sub ClickLink(ByVal objLink As LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(objLink, {New LinkLabelLinkClickedEventArgs(objLink.Links(0))})
+        Application.DoEvents()
+    End Sub
+
 End Module
 
 ''' <summary>
