@@ -1905,6 +1905,8 @@ extErr:
     Public Shared Function intCMGetSelectedTextCmbBox(ByVal ctlPrmCmbBox As ComboBox, _
                                       ByRef strPrmText As String) As Integer
         On Error GoTo extErr
+        intCMGetSelectedTextCmbBox = ctlPrmCmbBox.SelectedIndex
+        If intCMGetSelectedTextCmbBox >= 0 Then strPrmText = ctlPrmCmbBox.GetItemText(ctlPrmCmbBox.SelectedItem)
 
 extEnd:
         On Error Resume Next
@@ -1925,6 +1927,8 @@ extErr:
     Public Shared Function intCMSelectTextCmbBox(ByVal ctlPrmCmbBox As ComboBox, _
                                 ByVal strPrmText As String) As Integer
         On Error Resume Next
+        ctlPrmCmbBox.SelectedIndex = ctlPrmCmbBox.FindStringExact(strPrmText)
+        intCMSelectTextCmbBox = ctlPrmCmbBox.SelectedIndex
         If Err.Number Then
             MsgBox(Err.Number & " " & Err.Description, MsgBoxStyle.Critical, "intCMSelectTextCmbBox in clsCmnControl")
         End If
@@ -1986,6 +1990,7 @@ extErr:
     Public Shared Function blnListIsExistGl(ByRef objList_P As ListBox, _
                                  ByVal strValue_P As String) As Boolean
         On Error Resume Next
+        blnListIsExistGl = objList_P.Items.Contains(strValue_P)
 
         If Err.Number Then
             MsgBox(Err.Number & " " & Err.Description, MsgBoxStyle.Critical, "blnListIsExistGl in clsCmnControl")
@@ -2006,6 +2011,7 @@ extErr:
                         ByVal blnExceptExist_P As Boolean)
 
         On Error Resume Next
+        If blnExceptExist_P OrElse Not blnListIsExistGl(objList_P, strValue_P) Then objList_P.Items.Add(strValue_P)
         If Err.Number Then
             MsgBox(Err.Number & " " & Err.Description, MsgBoxStyle.Critical, "subListAddGl in clsCmnControl")
         End If
@@ -2022,6 +2028,7 @@ extErr:
                            ByVal strValue_P As String)
 
         On Error Resume Next
+        objList_P.Items.Remove(strValue_P)
         If Err.Number Then
             MsgBox(Err.Number & " " & Err.Description, MsgBoxStyle.Critical, "subListRemoveGl in clsCmnControl")
         End If
@@ -2038,6 +2045,18 @@ extErr:
     Public Shared Function lngListGetSelIndexGl(ByRef objList_P As Control, _
                                        ByRef lngValue_P() As Long) As Long
         On Error GoTo extErr
+        ' A CheckBox ListBox counts its checked items as the selected ones.
+        Dim objIdx As IList
+        If TypeOf objList_P Is CheckedListBox Then
+            objIdx = CType(objList_P, CheckedListBox).CheckedIndices
+        Else
+            objIdx = CType(objList_P, ListBox).SelectedIndices
+        End If
+        ReDim lngValue_P(objIdx.Count - 1)
+        For i As Integer = 0 To objIdx.Count - 1
+            lngValue_P(i) = objIdx(i)
+        Next
+        lngListGetSelIndexGl = objIdx.Count
 
 extEnd:
         On Error Resume Next
@@ -2058,6 +2077,17 @@ extErr:
     Public Shared Function lngListGetSelectedGl(ByRef objList_P As Control, _
                                        ByRef strValue_P() As String) As Long
         On Error GoTo extErr
+        Dim objItems As IList
+        If TypeOf objList_P Is CheckedListBox Then
+            objItems = CType(objList_P, CheckedListBox).CheckedItems
+        Else
+            objItems = CType(objList_P, ListBox).SelectedItems
+        End If
+        ReDim strValue_P(objItems.Count - 1)
+        For i As Integer = 0 To objItems.Count - 1
+            strValue_P(i) = CType(objList_P, ListBox).GetItemText(objItems(i))
+        Next
+        lngListGetSelectedGl = objItems.Count
 
 extEnd:
         On Error Resume Next
@@ -2076,6 +2106,11 @@ extErr:
     '　objList_P   As ListBox   -(I)コントロールオブジェクト
     Public Shared Function lngListGetSelCountGl(ByRef objList_P As Control) As Long
         On Error GoTo extErr
+        If TypeOf objList_P Is CheckedListBox Then
+            lngListGetSelCountGl = CType(objList_P, CheckedListBox).CheckedIndices.Count
+        Else
+            lngListGetSelCountGl = CType(objList_P, ListBox).SelectedIndices.Count
+        End If
 
 extEnd:
         On Error Resume Next
@@ -2094,6 +2129,13 @@ extErr:
     '　objList_P   As ListBox    -(I)コントロールオブジェクト
     Public Shared Sub subListAllSelectGl(ByRef objList_P As Control)
         On Error GoTo Exit1
+        For i As Integer = 0 To CType(objList_P, ListBox).Items.Count - 1
+            If TypeOf objList_P Is CheckedListBox Then
+                CType(objList_P, CheckedListBox).SetItemChecked(i, True)
+            Else
+                CType(objList_P, ListBox).SetSelected(i, True)
+            End If
+        Next
 Exit1:
 
         On Error Resume Next
@@ -2110,6 +2152,12 @@ Exit1:
     '　objList_P   As ListBox    -(I)コントロールオブジェクト
     Public Shared Sub subListClearSelectGl(ByRef objList_P As Control)
         On Error GoTo Exit1
+        For i As Integer = 0 To CType(objList_P, ListBox).Items.Count - 1
+            If TypeOf objList_P Is CheckedListBox Then
+                CType(objList_P, CheckedListBox).SetItemChecked(i, False)
+            End If
+        Next
+        CType(objList_P, ListBox).ClearSelected()
 Exit1:
 
         On Error Resume Next
