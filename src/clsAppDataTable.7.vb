@@ -505,7 +505,7 @@ Partial Public Class clsAppDataTable
                                 objTmp = strTmp
                             End If
                         Case Me.Columns(field_name(intI)).DataType Is DataType_double
-                            objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
+                            objTmp = clsCmnObject.getDouble(field_vals(intI), 0.0#)
                         Case Me.Columns(field_name(intI)).DataType Is DataType_integer
                             objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                         Case Me.Columns(field_name(intI)).DataType Is DataType_smallint
@@ -563,11 +563,11 @@ Partial Public Class clsAppDataTable
                         End If
                     Case Me.Columns(field_name(intI)).DataType Is DataType_double
                         ' A value that cannot be read as a number is stored as 0, not as DBNull.
-                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0.0#)
                     ' Decimal columns are converted through getDouble here. makeRecord has no such
                     ' case and stores the raw value.
                     Case Me.Columns(field_name(intI)).DataType Is DataType_decimal
-                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0)
+                        objTmp = clsCmnObject.getDouble(field_vals(intI), 0.0#)
                     Case Me.Columns(field_name(intI)).DataType Is DataType_integer
                         objTmp = clsCmnObject.getInteger(field_vals(intI), 0)
                     Case Me.Columns(field_name(intI)).DataType Is DataType_smallint
