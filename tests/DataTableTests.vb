@@ -21,11 +21,19 @@ Public Class DataTableTests
                                         New Object() {"E5", "apple", 10, 0.75}}
             Assert.True(objTable.record_add({"Code", "Name", "Qty", "Price"}, objRow))
         Next
+        ' record_add stores a number it cannot read as 0.
+        Assert.Equal(0, objTable.Rows(3)("Qty"))
+        objTable.Rows(3)("Qty") = DBNull.Value
         Return objTable
     End Function
 
     Private Shared Function Codes(ByVal objRows As IEnumerable(Of DataRow)) As String()
         Return objRows.Select(Function(r) r("Code").ToString()).ToArray()
+    End Function
+
+    ''' <summary>The codes in order; Select without a sort gives no fixed order under Mono.</summary>
+    Private Shared Function SortedCodes(ByVal objRows As IEnumerable(Of DataRow)) As String()
+        Return Codes(objRows).OrderBy(Function(s) s).ToArray()
     End Function
 
     Private Shared Function Codes(ByVal objTable As DataTable) As String()
@@ -111,6 +119,80 @@ Public Class DataTableTests
         Assert.Equal(0, objSchema.Rows.Count)
         Assert.Equal(0, objTable.m_objCreateDataTableSchema("Empty2", objErr).Rows.Count)
         Assert.Equal(0, objErr.m_getMsgCnt())
+    End Sub
+
+    '---------------------------------------------------------------- L5 queries
+    <Fact>
+    Public Sub L5_RowsAreFoundByCondition()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Dim strErr As String = ""
+
+        Dim strFilter As String = objTable.getConditionFilter({"Name", "Qty"}, {"apple", "10"}, " And [Price] < 0.6", True, strErr)
+        Assert.Equal("  1=1" & vbNewLine & " And [Name] = 'apple' " & vbNewLine & " And [Qty] = 10 " & vbNewLine & "  And [Price] < 0.6 " & vbNewLine, strFilter)
+        Assert.Equal({"A1"}, Codes(objTable.getDataRows(strFilter)))
+        Assert.Equal({"E5", "A1"}, Codes(objTable.getDataRows({"Name"}, {"apple"}, "Code DESC")))
+        Assert.Equal({"B2", "C3"}, Codes(objTable.getDataRows("[Qty] > 10", 0, 5, "Code")))
+        Assert.Equal({"B2"}, Codes(objTable.getDataRows("", 1, 1, "Qty DESC")))
+        Assert.Equal({"D4"}, Codes(objTable.getDataRows({"Qty"}, {""}, "", False, strErr)))
+        Assert.Equal(5, objTable.getDataRows({"Qty"}, {""}, "", True, strErr).Length)
+        Assert.Equal({"A1", "E5"}, SortedCodes(objTable.m_objGetDataRows(Arr("Name"), Arr("apple"), "", True, objErr)))
+        Assert.Equal({"D4"}, Codes(objTable.m_objGetDataRows("[Price] > 2", objErr)))
+        Assert.Equal({"A1", "E5", "B2", "C3", "D4"}, Codes(objTable.m_objGetDataRows(Arr("Name"), Arr(""), "", True, Arr("Qty", "Code"), Arr(True, True), Arr(False, False), objErr)))
+        Assert.Equal({"B2", "D4"}, SortedCodes(objTable.objCreateDataRows("[Price] > 0.2 And [Price] < 0.3 Or [Code] = 'D4'", objErr)))
+        Assert.Equal(0, objErr.m_getMsgCnt())
+    End Sub
+
+    <Fact>
+    Public Sub L5_FiltersMatchAllForNoInputAndFailForUnknownFields()
+        Dim objTable As clsAppDataTable = Stock()
+        Dim strErr As String = ""
+
+        Assert.Equal("  1=1" & vbNewLine, objTable.getConditionFilter(CType(Nothing, String()), Nothing, "", True, strErr))
+        Assert.Null(objTable.getConditionFilter({"Nope"}, {"1"}, "", True, strErr))
+        Assert.Contains("has not such a field(Nope)", strErr)
+        Assert.Equal("  [Code] " & vbNewLine & " ,[Qty] " & vbNewLine, objTable.getSelectFilter({"Code", "Qty"}))
+        Assert.Equal("", objTable.getSelectFilter({"Code", "Nope"}))
+        Assert.Contains("And [Name] = 'O''Neil'", objTable.getConditionFilter({"Name"}, {"O'Neil"}, "", True, strErr))
+    End Sub
+
+    <Fact>
+    Public Sub L5_SubTablesCarryTheMatchingRowsAndColumns()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+
+        Assert.Equal({"A1", "E5"}, SortedCodes(objTable.getSubDataRows({"Name"}, {"apple"}, "Apples", False).Rows.Cast(Of DataRow)()))
+        Assert.Equal("Apples", objTable.getSubDataRows(Arr("Name"), Arr("apple"), "Apples", False).TableName)
+        Assert.Equal({"E5", "A1"}, Codes(objTable.getSubDataRows_Sort("[Name] = 'apple'", "Price DESC")))
+        Assert.Equal({"B2", "C3"}, SortedCodes(objTable.getSubDataRows(Arr("Qty"), Arr(""), " And [Qty] >= 20", True, "Big", objErr).Rows.Cast(Of DataRow)()))
+        Assert.Equal(0, objTable.getSubDataRows("[Qty] > 100", "None", False).Rows.Count)
+
+        Dim objNames As clsAppDataTable = objTable.getSubDataColumns({"Name"}, "Names", True)
+        Assert.Equal(4, objNames.Rows.Count)
+        Assert.Equal(1, objNames.Columns.Count)
+        Dim objSub As clsAppDataTable = objTable.getSubTable("[Qty] = 10", {"Name", "Qty"}, "Tens", True)
+        Assert.Equal(1, objSub.Rows.Count)
+        Assert.Equal({"Name", "Qty"}, objSub.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
+        Dim objEx As clsAppDataTable = objTable.getSubTableEx(Arr("Code"), Arr("Name"), Arr("apple"), "Ex", False)
+        Assert.Equal({"A1", "E5"}, SortedCodes(objEx.Rows.Cast(Of DataRow)()))
+        Assert.Equal(1, objEx.Columns.Count)
+    End Sub
+
+    <Fact>
+    Public Sub L5_RowsAreFoundByKeyAndPosition()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Assert.True(objTable.createPrimaryKey({"Code"}, objErr))
+
+        Assert.Equal("banana", objTable.m_objGetDataRow_PrKey(Arr("B2"), objErr)("Name"))
+        Assert.Null(objTable.m_objGetDataRow_PrKey(Arr("Z9"), objErr))
+        Dim objRow As DataRow = Nothing
+        Assert.True(objTable.m_blnGetPrKeyRecord(Arr("Code"), Arr("C3"), objRow, objErr))
+        Assert.Equal("cherry", objRow("Name"))
+        Assert.Equal("C3", objTable.m_objGetDataRow_by_RowIndex(0)("Code"))
+        Assert.Null(objTable.m_objGetDataRow_by_RowIndex(9))
+        Assert.Equal("E5", objTable.m_objGetDataRow_Last()("Code"))
+        Assert.Null(New clsAppDataTable("Empty").m_objGetDataRow_Last())
     End Sub
 
 End Class
