@@ -195,4 +195,98 @@ Public Class DataTableTests
         Assert.Null(New clsAppDataTable("Empty").m_objGetDataRow_Last())
     End Sub
 
+    '---------------------------------------------------------------- L6 edits
+    <Fact>
+    Public Sub L6_RowsAreInsertedFromListsRowsAndCollections()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Dim objCopy As clsAppDataTable = Stock().objCreateDataTableSchema("Copy", objErr)
+
+        Assert.True(objCopy.m_blnInsert_DataRow(Arr("Code", "Qty"), Arr("Z9", 99), objErr))
+        Assert.True(objCopy.m_blnInsert_DataRow(objTable.Rows(0), objErr))
+        Assert.True(objCopy.m_blnInsert_DataRow({objTable.Rows(1), objTable.Rows(2)}, objErr))
+        Assert.True(objCopy.m_blnInsert_DataRow(objTable.Rows, objErr))
+        Assert.Equal({"Z9", "C3", "A1", "B2", "C3", "A1", "B2", "D4", "E5"}, Codes(objCopy))
+        Assert.Equal(99, objCopy.Rows(0)("Qty"))
+
+        Assert.False(objCopy.m_blnInsert_DataRow(Arr("Code", "Nope"), Arr("Y8", 1), objErr))
+        Assert.Equal(1, objErr.m_getMsgCnt())
+        Assert.False(objCopy.blnInsert_DataRow(Arr("Nope"), Arr(1), objErr))
+        Assert.True(objCopy.blnInsert_DataRow(Arr("Code", "Price"), Arr("Y8", "2.5")))
+        Assert.Equal(2.5, objCopy.m_objGetDataRow_Last()("Price"))
+        Assert.Equal(10, objCopy.Rows.Count)
+
+        Dim objNew As DataRow = objCopy.m_objAddDataRow_New()
+        Assert.Same(objCopy.m_objGetDataRow_Last(), objNew)
+        Dim objMade As DataRow = objCopy.makeRecord({"Code", "Qty", "Nope"}, {"M1", "7", 1})
+        Assert.Equal({"M1", "7"}, {objMade("Code").ToString(), objMade("Qty").ToString()})
+        Assert.Equal(11, objCopy.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub L6_RowsAreUpdatedByConditionAndByRow()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Dim strErr As String = ""
+
+        Assert.True(objTable.blnUpdate_DataRow({"Qty"}, {"11"}, {"Name"}, {"apple"}, strErr))
+        Assert.Equal({11, 11}, objTable.Select("[Name] = 'apple'").Select(Function(r) CInt(r("Qty"))))
+        Assert.True(objTable.blnUpdate_DataRow(Arr("Price"), Arr("9"), Arr("Code"), Arr("B2")))
+        Assert.Equal(9.0, objTable.Rows(2)("Price"))
+
+        Dim objChanges As clsAppDataTable = objTable.objCreateDataTableSchema("Changes", objErr)
+        objChanges.record_add({"Code", "Name", "Qty", "Price"}, {"C3", "cherries", 31, 1.6})
+        Assert.True(objTable.m_blnUpdate_DataRow(objChanges.Rows(0), Arr("Code"), "", True, Arr("Qty"), objErr))
+        Assert.Equal({"cherry", "31"}, {objTable.Rows(0)("Name").ToString(), objTable.Rows(0)("Qty").ToString()})
+        Assert.True(objTable.m_blnUpdate_DataRow(objChanges.Rows(0), Arr("Code"), "", True, Nothing, objErr))
+        Assert.Equal("cherries", objTable.Rows(0)("Name"))
+        Assert.Equal(1.6, objTable.Rows(0)("Price"))
+        Assert.Equal(0, objErr.m_getMsgCnt())
+        Assert.False(objTable.m_blnUpdate_DataRow(objChanges.Rows(0), Arr(), "", True, Nothing, objErr))
+        Assert.Equal(1, objErr.m_getMsgCnt())
+    End Sub
+
+    <Fact>
+    Public Sub L6_RowsAreDeletedAndRemoved()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Dim strErr As String = ""
+
+        Assert.True(objTable.blnDelete_DataRow({"Name"}, {"apple"}, strErr))
+        Assert.Equal({"C3", "B2", "D4"}, Codes(objTable))
+        Assert.False(objTable.blnDelete_DataRow({"Nope"}, {"x"}, strErr))
+        Assert.Contains("Nope", strErr)
+        Assert.True(objTable.record_remove(objTable.Rows(1)))
+        Assert.Equal({"C3", "D4"}, Codes(objTable))
+        Assert.True(objTable.record_remove(Stock().Rows(0)))
+        Assert.Equal(2, objTable.Rows.Count)
+        objTable.record_remove_all()
+        Assert.Equal(0, objTable.Rows.Count)
+
+        Dim objOther As clsAppDataTable = Stock()
+        Assert.True(objOther.m_blnDelete_DataRow_All(objErr))
+        Assert.Equal(0, objOther.Rows.Count)
+        Assert.Equal(4, objOther.Columns.Count)
+        objOther = Stock()
+        Assert.True(objOther.blnDelete_DataRow_All(objErr))
+        Assert.Equal(0, objOther.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub L6_RecordsAreAddedFromSharedFields()
+        Dim objTable As clsAppDataTable = Stock()
+        Dim objNames As New clsAppDataTable("Names")
+        objNames.appendField({"Name", "Code"}, {GetType(String), GetType(String)}, {20, 10})
+        Dim strErr As String = ""
+
+        objNames.record_add_contains_field(objTable, objTable.Rows(0))
+        objNames.record_add_contains_field(objTable, {objTable.Rows(1), objTable.Rows(2)})
+        Assert.Equal({"C3", "A1", "B2"}, Codes(objNames))
+        Assert.Equal("cherry", objNames.Rows(0)("Name"))
+        Assert.False(objNames.record_add({"Code", "Qty"}, {"X", 1}, strErr))
+        Assert.Contains("has not such a field( Qty )", strErr)
+        Assert.True(objNames.record_add(Arr("Code"), Arr("Q7")))
+        Assert.Equal(4, objNames.Rows.Count)
+    End Sub
+
 End Class
