@@ -289,4 +289,81 @@ Public Class DataTableTests
         Assert.Equal(4, objNames.Rows.Count)
     End Sub
 
+    '---------------------------------------------------------------- L7 sort and search
+    <Fact>
+    Public Sub L7_RowComparersOrderByTheirKeysAndFlags()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+
+        ' Qty descending with nulls lowest, then Code ascending: nulls go last when descending.
+        Dim objSorted As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.m_objCreateRowCompareArray(objTable, Arr("Qty", "Code"), Arr(False, True), Arr(True, True), objErr)
+        Assert.Equal({"C3", "B2", "A1", "E5", "D4"}, Codes(objSorted.Select(Function(c) c.getDataRow())))
+        ' Nulls highest, ascending: the null comes last.
+        Dim objNullHigh As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Qty", "Code"}, {True, True}, {False, False})
+        Assert.Equal({"A1", "E5", "B2", "C3", "D4"}, Codes(objNullHigh.Select(Function(c) c.getDataRow())))
+        Dim objDesc As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Price"}, False)
+        Assert.Equal({"D4", "C3", "E5", "A1", "B2"}, Codes(objDesc.Select(Function(c) c.getDataRow())))
+
+        Dim objA1 As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable.Rows(1), Arr("Name"))
+        Dim objE5 As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable.Rows(4), Arr("Name"))
+        Dim objB2 As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.m_objCreateRowCompareArray(objTable.Rows(2), Arr("Name"), Nothing, Nothing, objErr)
+        Assert.True(objA1 = objE5 AndAlso objA1 <= objE5 AndAlso objA1 >= objE5)
+        Assert.True(objA1 < objB2 AndAlso objB2 > objA1 AndAlso objA1 <> objB2)
+        Assert.False(objA1 > objB2 OrElse objA1 >= objB2)
+        Assert.Equal(0, objErr.m_getMsgCnt())
+
+        Assert.Null(clsAppDataTable.clsRowCompare.m_objCreateRowCompareArray(objTable, Arr("Qty"), Arr(), Arr(), objErr).FirstOrDefault(Function(c) c Is Nothing))
+        Dim strErr As String = ""
+        Assert.Empty(clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Qty", "Code"}, {True}, {True}, strErr))
+        Assert.NotEqual("", strErr)
+    End Sub
+
+    <Fact>
+    Public Sub L7_TablesAndRowsAreSorted()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+
+        Assert.Equal({"A1", "B2", "C3", "D4", "E5"}, Codes(objTable.objCreateSortedTable(Arr("Code"), True, "Sorted", objErr)))
+        Assert.Equal({"D4", "C3", "E5", "A1", "B2"}, Codes(objTable.objCreateSortedTable({"Price"}, False, "ByPrice", objErr)))
+        Assert.Equal({"C3", "B2", "E5", "A1", "D4"}, Codes(objTable.objCreateSortedTable(Arr("Qty", "Code"), Arr(False, False), Arr(True, True), "Mixed", objErr)))
+        Assert.Equal({"D4", "A1", "E5", "B2", "C3"}, Codes(objTable.m_objCreateSortedTable(Arr("Qty", "Code"), Arr(True, True), Arr(True, True), "Nulls", objErr)))
+        Assert.Equal({"E5", "D4", "C3", "B2", "A1"}, Codes(objTable.objCreateSortedDataRows("Code", False, objErr)))
+        Assert.Equal({"apple", "apple", "banana", "cherry", "date"}, objTable.objCreateSortedDataRows(Arr("Name", "Code"), True, objErr).Select(Function(r) r("Name").ToString()))
+        Assert.Equal(0, objErr.m_getMsgCnt())
+
+        objTable.makeSort({"Code"}, True)
+        Assert.Equal({"E5", "D4", "C3", "B2", "A1"}, Codes(objTable))
+        objTable.makeSort(Arr("Name", "Code"), Arr(False, True))
+        Assert.Equal({"D4", "C3", "B2", "A1", "E5"}, Codes(objTable))
+        objTable.execSort({"Price"})
+        Assert.Equal({"B2", "A1", "E5", "C3", "D4"}, Codes(objTable))
+        Assert.True(objTable.m_blnMakeSort(Arr("Qty", "Code"), Arr(False, True), Arr(True, True), objErr))
+        Assert.Equal({"C3", "B2", "A1", "E5", "D4"}, Codes(objTable))
+    End Sub
+
+    <Fact>
+    Public Sub L7_BinarySearchFindsRowsInASortedArray()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+        Dim objSorted As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Name"}, True)
+        Dim objProbe As New clsAppDataTable("Probe")
+        objProbe.appendField({"Name"}, {GetType(String)}, {20})
+        objProbe.record_add({"Name"}, {"apple"})
+        objProbe.record_add({"Name"}, {"fig"})
+        Dim objApple As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.createRowCompareArray(objProbe.Rows(0), Arr("Name"))
+        Dim objFig As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.createRowCompareArray(objProbe.Rows(1), Arr("Name"))
+
+        Assert.Equal("apple", clsAppDataTable.binarySearch(objApple, objSorted).getDataRow()("Name"))
+        Assert.Null(clsAppDataTable.binarySearch(objFig, objSorted))
+        Dim intAt As Integer = -1
+        Assert.NotNull(clsAppDataTable.objBinarySearch(objApple, objSorted, intAt))
+        Assert.InRange(intAt, 0, 1)
+        Dim intFr, intTo As Integer
+        Assert.Equal({"A1", "E5"}, SortedCodes(clsAppDataTable.objBinarySearch(objApple, objSorted, intFr, intTo).Select(Function(c) c.getDataRow())))
+        Assert.Equal({0, 1}, {intFr, intTo})
+        Assert.Equal(2, clsAppDataTable.m_objBinarySearch(objApple, objSorted, intFr, intTo, objErr).Length)
+        Assert.NotNull(clsAppDataTable.m_objBinarySearch(objApple, objSorted, intAt, objErr))
+        Assert.Null(clsAppDataTable.m_objBinarySearch(objFig, objSorted, intAt, objErr))
+    End Sub
+
 End Class
