@@ -833,7 +833,7 @@ Partial Public Class clsAppDataTable
         If IsNothing(strSubComp) = True Then
             objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl)
         Else
-            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl, strSubComp)
+            objSubRowComp = clsRowCompare.createRowCompareArray(objSubTbl, strSubComp, True)
         End If
 
         '   create the same component

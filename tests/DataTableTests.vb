@@ -366,4 +366,75 @@ Public Class DataTableTests
         Assert.Null(clsAppDataTable.m_objBinarySearch(objFig, objSorted, intAt, objErr))
     End Sub
 
+    '---------------------------------------------------------------- L8 set operations
+    ''' <summary>Orders: OrderNo, Code, Count; B2 ordered twice, X0 unknown to Stock.</summary>
+    Private Shared Function Orders() As clsAppDataTable
+        Dim objTable As New clsAppDataTable("Orders")
+        objTable.appendField({"OrderNo", "Code", "Count"}, {GetType(Integer), GetType(String), GetType(Integer)}, {0, 10, 0})
+        For Each objRow As Object() In {New Object() {1, "B2", 5}, New Object() {2, "X0", 1}, New Object() {3, "C3", 2}, New Object() {4, "B2", 7}}
+            objTable.record_add({"OrderNo", "Code", "Count"}, objRow)
+        Next
+        Return objTable
+    End Function
+
+    <Fact>
+    Public Sub L8_DuplicateRowsAreRemoved()
+        Dim objErr As New clsMessageBox
+        Dim objNames As clsAppDataTable = Stock().objCreateTable_SelectField({"Name"}, "Names", objErr)
+
+        Assert.Equal(4, objNames.objCreateUniqueTable("U", objErr).Rows.Count)
+        Assert.Equal(4, objNames.objCreateUniqueDataRows(objErr).Length)
+        Dim objCopy As clsAppDataTable = objNames.getCopy()
+        objCopy.makeUniqueTable()
+        Assert.Equal({"apple", "banana", "cherry", "date"}, objCopy.Rows.Cast(Of DataRow)().Select(Function(r) r("Name").ToString()))
+        objNames.m_subMakeUniqueTable()
+        Assert.Equal({"apple", "banana", "cherry", "date"}, objNames.Rows.Cast(Of DataRow)().Select(Function(r) r("Name").ToString()))
+        Assert.Equal(0, objErr.m_getMsgCnt())
+    End Sub
+
+    <Fact>
+    Public Sub L8_MinusAndIntersectCompareOnTheGivenFields()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+
+        Assert.Equal({"A1", "D4", "E5"}, SortedCodes(objTable.m_objGetMinusTable(Orders(), "Minus", Arr("Code"), Arr("Code"), objErr).Rows.Cast(Of DataRow)()))
+        Assert.Equal({"A1", "D4", "E5"}, SortedCodes(objTable.makeMinusTable(Orders(), "Minus", Arr("Code"), Arr("Code"), objErr).Rows.Cast(Of DataRow)()))
+        Dim objBoth As clsAppDataTable = objTable.makeIntersect(Orders(), "Both", False, {"Code"}, {"Code"})
+        Assert.Equal({"B2", "C3"}, SortedCodes(objBoth.Rows.Cast(Of DataRow)()))
+        Assert.Equal(4, objBoth.Columns.Count)
+        Assert.Equal(0, objErr.m_getMsgCnt())
+    End Sub
+
+    <Fact>
+    Public Sub L8_TablesAreJoinedOnTheirKeys()
+        Dim objTable As clsAppDataTable = Stock()
+        Dim stcMain As New clsAppDataTable.STC_JOINT_TABLE_EX With {.m_strKeyField = {"Code"}, .m_strFltrFlds = {}, .m_strFltrVals = {}}
+        Dim stcSub As New clsAppDataTable.STC_JOINT_TABLE_EX With {.m_strKeyField = {"Code"}, .m_strFltrFlds = {}, .m_strFltrVals = {}}
+
+        Dim objAll As clsAppDataTable = objTable.makeJointTableEx_All(stcMain, stcSub, Orders(), "Joined")
+        Assert.Equal({"Code", "Name", "Qty", "Price", "OrderNo", "Count"}, objAll.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
+        Assert.Equal({"B2|1", "B2|4", "C3|3"}, objAll.Rows.Cast(Of DataRow)().Select(Function(r) r("Code").ToString() & "|" & r("OrderNo").ToString()).OrderBy(Function(s) s))
+        Assert.Equal("Joined", objAll.TableName)
+
+        Dim objSome As clsAppDataTable = objTable.makeJointTableEx(stcMain, stcSub, Orders(), "Some", {"Name", "Count"})
+        Assert.Equal({"Name", "Code", "Count"}, objSome.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
+        Assert.Equal(3, objSome.Rows.Count)
+        Assert.Equal(2, objTable.makeJointTableEx(stcMain, stcSub, Orders(), True, "U", {"Name"}).Rows.Count)
+
+        stcSub.m_strFltrFlds = {"Count"}
+        stcSub.m_strFltrVals = {"7"}
+        Assert.Equal({"4"}, objTable.m_objGetJoinTableEx_All(stcMain, stcSub, Orders(), "F").Rows.Cast(Of DataRow)().Select(Function(r) r("OrderNo").ToString()))
+        Assert.Equal(1, objTable.m_objGetJoinTableEx(stcMain, stcSub, Orders(), "F2").Rows.Count)
+
+        Dim stcMainW As New clsAppDataTable.STC_JOINT_TABLE_WEX(0)
+        Dim stcSubW As New clsAppDataTable.STC_JOINT_TABLE_WEX(0)
+        stcMainW.m_objKeyFlds.m_subAdd("Code")
+        stcSubW.m_objKeyFlds.m_subAdd("Code")
+        stcMainW.m_objSelFlds.m_subAdd("Name")
+        stcMainW.m_objSelVals.m_subAdd("banana")
+        Dim objW As clsAppDataTable = objTable.makeJointTableWEx(stcMainW, stcSubW, Orders(), False, "W", Arr("Name", "OrderNo"))
+        Assert.Equal({"1", "4"}, objW.Rows.Cast(Of DataRow)().Select(Function(r) r("OrderNo").ToString()).OrderBy(Function(s) s))
+        Assert.Equal(2, objTable.m_objGetJoinTableWEx(stcMainW, stcSubW, Orders(), True, "W2").Rows.Count)
+    End Sub
+
 End Class
