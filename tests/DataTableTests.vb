@@ -437,4 +437,73 @@ Public Class DataTableTests
         Assert.Equal(2, objTable.m_objGetJoinTableWEx(stcMainW, stcSubW, Orders(), True, "W2").Rows.Count)
     End Sub
 
+    '---------------------------------------------------------------- L9 cursor and columns
+    <Fact>
+    Public Sub L9_CursorWalksTheRowsAndReadsTheCurrentOne()
+        Dim objTable As clsAppDataTable = Stock()
+
+        Assert.True(objTable.read_first())
+        Assert.Equal("C3", objTable.getString("Code"))
+        Assert.True(objTable.read_next())
+        Assert.Equal("A1", objTable.get_curr_row()("Code"))
+        Assert.Equal(10, objTable.getInteger("Qty"))
+        Assert.Equal(0.5, objTable.getDouble(3))
+        Assert.Equal("0.50", objTable.getString("Price", False, "", 2))
+        Assert.True(objTable.read_prev())
+        Assert.Equal("cherry", objTable.getString(1))
+        Assert.False(objTable.read_prev())
+        Assert.Null(objTable.get_curr_row())
+        Assert.True(objTable.read_at(3))
+        Assert.Null(objTable.getObject("Qty"))
+        Assert.Equal(-1, objTable.getInteger("Qty", False, -1))
+        Assert.Equal(DBNull.Value, objTable.getObject(2))
+        objTable.setObject("Qty", 40)
+        objTable.setObject(1, "dates")
+        Assert.Equal({"40", "dates"}, {objTable.Rows(3)("Qty").ToString(), objTable.Rows(3)("Name").ToString()})
+        Assert.True(objTable.read_last())
+        Assert.Equal("E5", objTable.getString("Code"))
+        Assert.False(objTable.read_next())
+        Assert.False(objTable.read_at(5))
+        Assert.Equal("C3", objTable.getString_first_row("Code"))
+        Assert.Equal(30, objTable.getInteger_first_row("Qty"))
+        Assert.Equal("none", objTable.getClone().getString(0, False, "none"))
+    End Sub
+
+    <Fact>
+    Public Sub L9_ColumnsAreReadWhole()
+        Dim objTable As clsAppDataTable = Stock()
+        Dim strErr As String = ""
+
+        Assert.Equal({"Code", "Name", "Qty", "Price"}, objTable.getColumnNames())
+        Assert.Equal(5, objTable.getRecCount())
+        Assert.Equal({"30", "10", "20", "-", "10"}, objTable.getColumnData_as_string("Qty", "-", 0, strErr))
+        Assert.Equal({"1.50", "0.50", "0.25", "3.00", "0.75"}, objTable.getString_column_data("Price", "", 2))
+        Assert.Equal({30, 10, 20, -1, 10}, objTable.getColumnData_as_integer("Qty", -1, strErr))
+        Assert.Equal({30, 10, 20, 0, 10}, objTable.getInteger_column_data("Qty"))
+        Assert.Equal({1.5, 0.5, 0.25, 3.0, 0.75}, objTable.getColumnData_as_double("Price", 0, strErr))
+        Assert.Equal(DBNull.Value, objTable.getColumnData_as_object("Qty", strErr)(3))
+        Dim objErr As New clsMessageBox
+        Assert.Equal({"apple", "apple"}, objTable.getColumnData_as_string("Name", "", 0, Arr("Qty"), Arr("10"), "", True, objErr))
+
+        Assert.Null(objTable.getColumnData_as_string("Nope", "", 0, strErr))
+        Assert.Contains("has not such field(Nope)", strErr)
+        Assert.Null(objTable.getColumnData_as_double("Nope", 0, strErr))
+    End Sub
+
+    <Fact>
+    Public Sub L9_CopiesAndClonesAreIndependent()
+        Dim objErr As New clsMessageBox
+        Dim objTable As clsAppDataTable = Stock()
+
+        Dim objCopy As clsAppDataTable = objTable.getCopy("Copy")
+        Assert.Equal(Codes(objTable), Codes(objCopy))
+        objCopy.Rows(0)("Code") = "Z9"
+        Assert.Equal("C3", objTable.Rows(0)("Code"))
+        Assert.Equal(5, objTable.m_objGetCopy(objErr).Rows.Count)
+        Assert.Equal(5, objTable.m_objGetCopy().Rows.Count)
+        Dim objClone As clsAppDataTable = objTable.getClone()
+        Assert.Equal(0, objClone.Rows.Count)
+        Assert.Equal(4, objClone.Columns.Count)
+    End Sub
+
 End Class
