@@ -997,17 +997,19 @@ Public Class clsCmnString
             ''------------------------------------------------------------
             '' get 1 character.(Multi Byte)
             ''------------------------------------------------------------
-            intAsc = Asc(Mid(strValue, intLoop, 1))
+            ' Counted in Shift_JIS bytes, as Asc does on a Japanese system, whatever this machine's
+            ' code page is.
+            intAsc = System.Text.Encoding.GetEncoding(932).GetByteCount(Mid(strValue, intLoop, 1))
 
             ''------------------------------------------------------------
             '' set count chars.(Multi Byte)
             ''------------------------------------------------------------
-            If (0 < intAsc) And (intAsc < 256) Then
+            If intAsc = 1 Then
 
                 intCount = intCount + 1
             End If
         Next
-        ' Characters with a code from 1 to 255 count as narrow, and every other character as one
+        ' Characters of one Shift_JIS byte count as narrow, and every other character as one
         ' full unit. Narrow ones count half each, with an odd one rounded up. Example: "AB" plus
         ' two full-width characters gives 4 - 2 \ 2 = 3, and "ABC" gives 2.
         Return (intLen - intCount \ 2)

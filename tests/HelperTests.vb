@@ -92,4 +92,84 @@ Public Class HelperTests
         Assert.True(New clsObjectArray().blnSameContents(New clsObjectArray()))
     End Sub
 
+    '---------------------------------------------------------------- L12 clsCmnString
+    <Fact>
+    Public Sub L12_StringsAreSplitAndJoined()
+        Dim objErr As New clsMessageBox
+        Dim strParts As String() = Nothing
+
+        clsCmnString.m_subSplitStringExGl(",255,255,0", strParts)
+        Assert.Equal({"255", "255", "0"}, strParts)
+        clsCmnString.m_subSplitStringExGl("/ a /" & vbCrLf & " b", strParts)
+        Assert.Equal({"a", "b"}, strParts)
+        clsCmnString.m_subSplitStringExGl("  ", strParts)
+        Assert.Empty(strParts)
+        Assert.Equal({"a", "", "b"}, clsCmnString.m_objSplitString(" a,, b ", ",", objErr).getStrArray())
+        Assert.Equal({1, 3, 20}, clsCmnString.m_objSplitString_to_Integer(";20;1; 3", True, objErr).getIntArray())
+        Assert.Equal(0, objErr.m_getMsgCnt())
+        Assert.Null(clsCmnString.m_objSplitString_to_Integer(";2;x", False, objErr))
+        Assert.Equal(1, objErr.m_getMsgCnt())
+        clsCmnString.subSplitStringGl("a, b" & vbCrLf & ",c", ",", strParts)
+        Assert.Equal({"a", "b", "c"}, strParts)
+
+        Assert.Equal({"a", "b", "c"}, clsCmnString.getConcatStringArray({"a"}, {"b", "c"}))
+        Assert.Equal("a/b", clsCmnString.strConcatStrArrayGl({" a", "b "}, "/"))
+        Assert.Equal("", clsCmnString.strConcatStrArrayGl(Nothing, "/"))
+        Assert.Equal("a,b", clsCmnString.strSubstringByDelmCount("a,b,c", ",", 2, False))
+        Assert.Equal("a,b,", clsCmnString.strSubstringByDelmCount("a,b,c", ",", 2, True))
+        Assert.Equal("abc", clsCmnString.strSubstringByDelmCount("abc", ",", 1, False))
+        Assert.Equal("abc", clsCmnString.strGetWithoutComment("abc ' x", "'"))
+    End Sub
+
+    <Fact>
+    Public Sub L12_StringSetsAreCombined()
+        Dim strDup As String() = {}
+        Assert.Equal({"a", "b"}, clsCmnString.getSet_of_Unique({"b", "a", "b", "b"}, False, strDup))
+        Assert.Equal({"b", "b"}, strDup)
+        Assert.Empty(clsCmnString.getSet_of_Unique(Nothing, False))
+        Assert.Equal({"a", "c"}, clsCmnString.getSet_of_Minus({"c", "a", "b"}, False, {"b", "d"}, False))
+        Assert.Equal({"a", "b", "c"}, clsCmnString.getSet_of_Union({"b", "a"}, False, {"c", "a"}, False))
+        Assert.Equal({"b", "c"}, clsCmnString.getSet_of_Intersect({"c", "a", "b"}, False, {"b", "c", "d"}, False))
+        Assert.Empty(clsCmnString.getSet_of_Intersect({"a"}, False, {}, False))
+    End Sub
+
+    <Fact>
+    Public Sub L12_CharactersAreChecked()
+        Assert.True(clsCmnString.blnIsNumericHalfString("1.5", True))
+        Assert.False(clsCmnString.blnIsNumericHalfString("1.5", False))
+        Assert.False(clsCmnString.blnIsNumericHalfString("-1", True))
+        Assert.True(clsCmnString.blnIsNumericHalfString("", False, True))
+        Assert.True(clsCmnString.blnIsAlphaHalfString("abZ"))
+        Assert.False(clsCmnString.blnIsAlphaHalfString("ab1"))
+        Assert.True(clsCmnString.blnIsOnlyCharOf("+12.5", "+-0123456789."))
+        Assert.False(clsCmnString.m_blnIsOnlyCharOf("12a", "0123456789"))
+        Assert.Equal(2, clsCmnString.m_intGetCharCount("a.b.c", "."))
+        Assert.True(clsCmnString.blnIsEmptyString("  "))
+        Assert.True(clsCmnString.isEmptyString(" 　 "))
+        Assert.False(clsCmnString.isEmptyString(" x "))
+        Dim strFound As String = ""
+        Assert.True(clsCmnString.blnSearchSingleString("abc", "xyb", strFound))
+        Assert.Equal("b", strFound)
+        Assert.Equal(1, clsCmnString.intSearchIndex({"A", "b"}, "B", False))
+        Assert.Equal(-1, clsCmnString.intSearchIndex({"A", "b"}, "B"))
+        Assert.Equal(0L, clsCmnString.lngSearchIndex({"A", "b"}, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub L12_WidthsCommasPaddingAndDates()
+        Assert.Equal(3, clsCmnString.intGetStrCountWide("AB漢字"))
+        Assert.Equal("ABC1", clsCmnString.strCnvToHalfUpper(" ａｂｃ１　"))
+        Assert.Equal("ＡＢ１", clsCmnString.strCnvToWide("AB1"))
+        Assert.Equal(8, clsCmnString.intEditComma("1234.5", 6, 2, True))
+        Assert.Equal(7, clsCmnString.intEditComma("1234.5", 6, 2, False))
+        Assert.Equal(3, clsCmnString.intEditComma("abc", 6, 2, True))
+        Assert.Equal("00012", clsCmnString.strCMPadChar("12", "0", 5, True))
+        Assert.Equal("12  ", clsCmnString.strCMPadChar("12", " ", 4, False))
+        Assert.Equal("123456", clsCmnString.strCMPadChar("123456", "0", 5, True))
+        Assert.Equal("a-b-", clsCmnString.strReplace("aXbx", "x", "-"))
+        Assert.Equal("2024/01/31 00:00:00", clsCmnString.strCnvCharToDate("20240131", True))
+        Assert.Equal("2024/01/05", clsCmnString.varDateFormat(2024, 1, 5))
+        Assert.Equal("07:05:00", clsCmnString.varTimeFormat(7, 5, 0))
+    End Sub
+
 End Class
