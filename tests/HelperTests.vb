@@ -172,4 +172,84 @@ Public Class HelperTests
         Assert.Equal("07:05:00", clsCmnString.varTimeFormat(7, 5, 0))
     End Sub
 
+    '---------------------------------------------------------------- L13 clsCmnObject
+    <Fact>
+    Public Sub L13_TypesAreCheckedStrictlyAndLoosely()
+        Assert.True(clsCmnObject.m_blnInteger_Strict(1))
+        Assert.False(clsCmnObject.m_blnInteger_Strict(1L))
+        Assert.True(clsCmnObject.m_blnString_Strict("1"))
+        Assert.True(clsCmnObject.m_blnString(2.5))
+        Assert.False(clsCmnObject.m_blnString(DBNull.Value))
+        Assert.True(clsCmnObject.m_blnDouble(" -1.5 "))
+        Assert.False(clsCmnObject.m_blnDouble("1-2"))
+        Assert.False(clsCmnObject.m_blnDouble("-."))
+        Assert.True(clsCmnObject.m_blnInteger("12"))
+        Assert.False(clsCmnObject.m_blnInteger("1.5"))
+        Assert.False(clsCmnObject.m_blnInteger("3000000000"))
+        Assert.True(clsCmnObject.m_blnBool("TRUE"))
+        Assert.False(clsCmnObject.m_blnBool(" true"))
+        Assert.True(clsCmnObject.m_blnByte("255"))
+        Assert.False(clsCmnObject.m_blnByte("256"))
+        Assert.True(clsCmnObject.m_blnDecimal("12.50"))
+        Assert.False(clsCmnObject.m_blnDecimal("x"))
+        Assert.True(clsCmnObject.m_blnDateTime("2024/01/31"))
+        Assert.False(clsCmnObject.m_blnDateTime(""))
+        Assert.True(clsCmnObject.isStrNull("  "))
+        Assert.True(clsCmnObject.isStrValid(" a "))
+    End Sub
+
+    <Fact>
+    Public Sub L13_ValuesAreReadWithDefaults()
+        Assert.Equal(12, clsCmnObject.m_intGetInteger(" 12 ", -1))
+        Assert.Equal(-1, clsCmnObject.m_intGetInteger("abc", -1))
+        Assert.Equal(1.5, clsCmnObject.m_dblGetDouble("1.5", 0))
+        Assert.Equal(-1.0, clsCmnObject.m_dblGetDouble("", -1))
+        Assert.Equal("x", clsCmnObject.m_strGetString(DBNull.Value, "x"))
+        Assert.Equal("a", clsCmnObject.m_strGetString_Trimming(" a ", ""))
+        Assert.Equal(" a ", clsCmnObject.m_strGetString_Trim_Non(" a ", ""))
+        Assert.Equal("a", clsCmnObject.getString_Trimming(" a "))
+        Assert.Equal(12.5D, clsCmnObject.m_dcmGetDecimal("12.5"))
+        Assert.True(clsCmnObject.m_blnGetBool("1"))
+        Assert.True(clsCmnObject.m_blnGetBool("x", True))
+        Assert.Equal(2.0, clsCmnObject.getDouble(2.5, 0))
+        Assert.Equal(2.46, clsCmnObject.getDouble("2.456", 2))
+        Assert.Equal(2.456, clsCmnObject.getDouble("2.456"))
+        Assert.Equal(7, clsCmnObject.getInteger("7"))
+        Assert.Equal(CByte(9), clsCmnObject.getByte("9"))
+        Assert.False(clsCmnObject.getBool("maybe"))
+        Dim dtm As New DateTime(2024, 1, 31, 13, 5, 9)
+        Assert.Equal("2024/01/31 13:05:09", clsCmnObject.getDateTime(dtm))
+        Assert.Equal("20240131", clsCmnObject.m_strGetDateFormat(dtm, "yyyyMMdd"))
+        Assert.Equal("none", clsCmnObject.m_strGetDateFormat("no date", "yyyyMMdd", "none"))
+        Assert.Equal("2024/01/31", clsCmnObject.m_strGetDate(dtm))
+    End Sub
+
+    <Fact>
+    Public Sub L13_ColoursMinMaxWidthsAndSplits()
+        Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb(), clsCmnObject.m_objGetColor(",255,255,0").ToArgb())
+        Assert.Equal(Color.Empty, clsCmnObject.m_objGetColor(",255,256,0"))
+        Assert.Equal(Color.FromArgb(1, 2, 3).ToArgb(), clsCmnObject.getColor(New Object() {1, 2, 3}).ToArgb())
+        Assert.Equal(Color.FromArgb(1, 2, 3).ToArgb(), clsCmnObject.getColor(1, 2, 3).ToArgb())
+        Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb(), clsCmnObject.getColor("/0/128/255").ToArgb())
+        Assert.Equal("#FF0800", clsCmnObject.getColorNo(",255,8,0"))
+        Assert.Equal("#123456", clsCmnObject.getColorNo("#123456"))
+        Assert.Equal("bad", clsCmnObject.getColorNo(CObj(Nothing), "bad"))
+
+        Assert.Equal(2, clsCmnObject.objMin(2, 5))
+        Assert.Equal(5, clsCmnObject.objMax(2, 5))
+        Assert.Equal(1, clsCmnObject.objMin(Arr(3, 1, 2)))
+        Assert.Equal(3, clsCmnObject.objMax(Arr(3, 1, 2)))
+        Assert.Null(clsCmnObject.objMin(New clsObjectArray()))
+
+        Assert.True(clsCmnObject.isHalfString("ｱAB"))
+        Assert.False(clsCmnObject.isHalfString("A漢"))
+        Assert.True(clsCmnObject.isWideString("ＡＢ"))
+        Assert.Equal("AB1", clsCmnObject.strToHalfString("ＡＢ１"))
+        Assert.Equal("ＡＢ１", clsCmnObject.strToWideString("AB1"))
+
+        Assert.Equal(3, clsCmnObject.intGetSplitCount("a,b,c", ","))
+        Assert.True(clsCmnObject.blnEqualSplit_as_String("a,b", "a,b,c", ","))
+        Assert.False(clsCmnObject.blnEqualSplit_as_String("a,b,c", "a,b", ","))
+    End Sub
+
 End Class
