@@ -252,4 +252,77 @@ Public Class HelperTests
         Assert.False(clsCmnObject.blnEqualSplit_as_String("a,b,c", "a,b", ","))
     End Sub
 
+    '---------------------------------------------------------------- L14 clsCmnFunction
+    <Fact>
+    Public Sub L14_FractionsDatesAndSwaps()
+        Assert.Equal(1.5, clsCmnFunction.dblFromFraction("1 1/2"))
+        Assert.Equal(0.75, clsCmnFunction.dblFromFraction("3/4"))
+        Assert.Equal(2.0, clsCmnFunction.dblFromFraction("2"))
+        Assert.Equal(-1.0, clsCmnFunction.dblFromFraction("x/2", -1.0))
+        Assert.Equal(0.67, clsCmnFunction.dblFromFraction("2/3", 2))
+        Assert.Equal(Double.MaxValue, clsCmnFunction.dblFromFraction("a", 2))
+
+        Dim strA As String = "a", strB As String = "b"
+        clsCmnFunction.swap(strA, strB)
+        Assert.Equal({"b", "a"}, {strA, strB})
+        Dim objA As Object = 1, objB As Object = "x"
+        clsCmnFunction.swap(objA, objB)
+        Assert.Equal({"x", 1}, {objA, objB})
+
+        Assert.Equal({True, False, True, False}, {2000, 1900, 2024, 2023}.Select(Function(y) clsCmnFunction.isLeapYear(y)))
+        Assert.Equal({True, True, False, False}, {2, 11, 12, 13}.Select(Function(m) clsCmnFunction.isShortMonth(m)))
+    End Sub
+
+    <Fact>
+    Public Sub L14_ArraysAreShiftedSortedAndSearched()
+        Dim objArr As Object() = {"a", "b", "c", "d", "e"}
+        clsCmnFunction.ArrayShift(objArr, 0, 2, 1)
+        Assert.Equal(New Object() {"a", "a", "b", "c", "e"}, objArr)
+
+        Dim objNums As Object() = {5, 2, 8, 2, 9, 1}
+        clsCmnFunction.QuickSortA(objNums)
+        Assert.Equal(New Object() {1, 2, 2, 5, 8, 9}, objNums)
+        clsCmnFunction.QuickSortD(objNums)
+        Assert.Equal(New Object() {9, 8, 5, 2, 2, 1}, objNums)
+        clsCmnFunction.QSort(objNums, 0, 5)
+        Assert.Equal(New Object() {1, 2, 2, 5, 8, 9}, objNums)
+        Dim objPart As Object() = {3, 1, 2, 0}
+        clsCmnFunction.QSortD(objPart, 0, 2)
+        Assert.Equal(New Object() {3, 2, 1, 0}, objPart)
+
+        Dim intAt As Integer = -1
+        Assert.True(clsCmnFunction.blnBSearch(8, objNums, intAt))
+        Assert.Equal(4, intAt)
+        Assert.False(clsCmnFunction.blnBSearch(4, objNums, intAt))
+        Dim intFr, intTo As Integer
+        Assert.True(clsCmnFunction.blnBSearch(2, objNums, intFr, intTo))
+        Assert.Equal({1, 2}, {intFr, intTo})
+        Dim intLow, intUpp As Integer
+        Assert.False(clsCmnFunction.blnBSearch(6, objNums, 0, 5, intLow, intUpp, intAt))
+        Assert.Equal({3, 4}, {intLow, intUpp})
+        Assert.False(clsCmnFunction.blnBSearch(0, objNums, 0, 5, intLow, intUpp, intAt))
+        Assert.Equal({-1, 0}, {intLow, intUpp})
+        Assert.False(clsCmnFunction.blnBSearch(1, objNums, 3, 1, intAt))
+    End Sub
+
+    <Fact>
+    Public Sub L14_ProcessesAreRunAndFound()
+        Dim intId As Integer = 0
+        Assert.True(clsCmnFunction.execProcess("/bin/sh", "-c ""exit 3""", "", AppWinStyle.Hide, True, intId))
+        Assert.True(intId > 0)
+
+        Dim objWatch As Stopwatch = Stopwatch.StartNew()
+        intId = 0
+        Assert.True(clsCmnFunction.execProcess("sleep", "2", "", AppWinStyle.Hide, False, intId))
+        Assert.True(objWatch.ElapsedMilliseconds < 1500)
+        Dim objChild As Process = Process.GetProcessById(intId)
+        Assert.False(objChild.HasExited)
+        objChild.WaitForExit()
+
+        Assert.False(clsCmnFunction.execProcess("/no/such/program", "", "", AppWinStyle.Hide, True))
+        Dim objPrev As Process = clsCmnFunction.GetPreviousProcess()
+        Assert.True(objPrev Is Nothing OrElse objPrev.Id <> Process.GetCurrentProcess().Id)
+        Assert.Equal(Microsoft.VisualBasic.Interaction.Command(), String.Join(" ", clsCmnFunction.GetCommandLineArgs()))
+    End Sub
+
 End Class
