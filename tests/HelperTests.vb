@@ -325,4 +325,69 @@ Public Class HelperTests
         Assert.Equal(Microsoft.VisualBasic.Interaction.Command(), String.Join(" ", clsCmnFunction.GetCommandLineArgs()))
     End Sub
 
+    '---------------------------------------------------------------- L15 clsFileSystem
+    ''' <summary>Paths are built with backslashes, as the program builds them (MONO_IOMAP=all).</summary>
+    <Fact>
+    Public Sub L15_FoldersAndFilesAreCreatedCopiedAndDeleted()
+        Dim objFs As New clsFileSystem
+        Dim strRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "vcp-fs-" & IO.Path.GetRandomFileName())
+        Try
+            Assert.True(objFs.blnDirectoryCreate(strRoot & "\a\b"))
+            Assert.True(IO.Directory.Exists(IO.Path.Combine(strRoot, "a", "b")))
+            Assert.True(objFs.blnDirectoryExists(strRoot & "\a\b"))
+            IO.File.WriteAllText(IO.Path.Combine(strRoot, "a", "x.txt"), "data")
+            Assert.True(objFs.blnFileExists(strRoot & "\a\x.txt"))
+            Assert.False(objFs.blnFileExists(strRoot & "\a\none.txt"))
+
+            Assert.True(objFs.blnFileCopy(strRoot & "\a\x.txt", strRoot & "\c\y.txt", False))
+            Assert.Equal("data", IO.File.ReadAllText(IO.Path.Combine(strRoot, "c", "y.txt")))
+            Assert.False(objFs.blnFileCopy(strRoot & "\a\x.txt", strRoot & "\c\y.txt", False))
+            Assert.True(objFs.blnFileCopy(strRoot & "\a\x.txt", strRoot & "\c\y.txt", True))
+            Assert.True(objFs.blnFileDelete(strRoot & "\c\y.txt"))
+            Assert.False(IO.File.Exists(IO.Path.Combine(strRoot, "c", "y.txt")))
+
+            Assert.False(objFs.blnDirectoryDelete(strRoot & "\a"))
+            Assert.True(objFs.blnDirectoryDelete(strRoot & "\a", True))
+            Assert.False(IO.Directory.Exists(IO.Path.Combine(strRoot, "a")))
+        Finally
+            IO.Directory.Delete(strRoot, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub L15_PathsAreTakenApartAndResolved()
+        Dim objFs As New clsFileSystem
+        Dim objErr As New clsMessageBox
+        Dim strRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "vcp-fs-" & IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(IO.Path.Combine(strRoot, "a", "b"))
+        Dim strCurrent As String = objFs.strGetCurrentDir()
+        Try
+            Assert.Equal("x.tar.gz", objFs.m_strGetFileName("dir/x.tar.gz", True))
+            Assert.Equal("x.tar", objFs.m_strGetFileName("dir/x.tar.gz", False, objErr))
+            Assert.Equal(".gz", objFs.strGetExtension("dir/x.tar.gz"))
+            Assert.Equal("", objFs.strGetExtension("dir/x"))
+            Assert.Equal(IO.Path.Combine("dir", "x.tar"), objFs.m_strGetPathWithoutExt(IO.Path.Combine("dir", "x.tar.gz"), objErr))
+            Assert.Equal("dir", objFs.strGetDirName(IO.Path.Combine("dir", "x.txt")))
+            Assert.Equal(IO.Path.Combine("p", "q"), objFs.strGetCombinedPath("p", "q"))
+            Assert.Equal({IO.Path.Combine("p", "q"), IO.Path.Combine("r", "s")}, objFs.strGetCombinedPath(Arr("p", "r"), Arr("q", "s")))
+            Assert.Empty(objFs.strGetCombinedPath(Arr("p"), Arr("q", "s")))
+
+            Assert.True(objFs.blnSetCurrentDir(strRoot))
+            Assert.Equal(IO.Path.Combine(strRoot, "a", "f.txt"), objFs.m_strGetFullPath("a" & IO.Path.DirectorySeparatorChar & "f.txt", objErr))
+            Assert.False(objFs.blnSetCurrentDir(IO.Path.Combine(strRoot, "none")))
+            Assert.True(objFs.blnSetCurrentDir(strCurrent))
+            Assert.Equal(IO.Path.Combine(strRoot, "a", "b"), objFs.strGetDirBasedOnSpecDir(strRoot, "a\b"))
+            Assert.Equal(IO.Path.Combine(strRoot, "a", "f.txt"), objFs.m_strGetDirBasedOnSpecPath(strRoot, IO.Path.Combine("a", "f.txt"), objErr))
+            Assert.Equal(strCurrent, objFs.strGetCurrentDir())
+
+            Assert.Equal("/", objFs.strGetDriveName(strRoot))
+            Assert.True(objFs.blnDriveExists(strRoot))
+            Assert.Contains("/", objFs.strGetFixedDriveNames())
+            Assert.Equal(0, objErr.m_getMsgCnt())
+        Finally
+            objFs.blnSetCurrentDir(strCurrent)
+            IO.Directory.Delete(strRoot, True)
+        End Try
+    End Sub
+
 End Class
