@@ -172,4 +172,27 @@ Public Class MainFormTests
         Assert.Equal(objDefault, btnCalc.BackColor)
     End Sub
 
+    <Fact>
+    Public Sub L3_MoneyArithmeticRoundsAsTheCalculationsExpect()
+        Assert.Equal(18.0, New clsAppDouble(17.5).m_dblRound45(0))
+        Assert.Equal(17.0, New clsAppDouble(17.49).m_dblRound45(0))
+        Assert.Equal(-2.35, New clsAppDouble(-2.345).m_dblRound45(2))
+        Assert.Equal(2.34, New clsAppDouble(2.345).m_dblRound56(2))
+        Assert.Equal(2.35, New clsAppDouble(2.341).m_dblRoundUpper(2))
+        Assert.Equal(652.0, New clsAppDouble(651.2).m_dblRoundUpper(0))
+        Assert.Equal(651.0, New clsAppDouble(651.0).m_dblRoundUpper(0))
+        Assert.Equal(-2.34, New clsAppDouble(-2.349).m_dblRoundLower(2))
+
+        ' 1200 at 15% is 180; plus its 5% tax 9; the operators mix clsAppDouble, Double and Integer.
+        Dim objPrice As New clsAppDouble(1200)
+        Dim objComm As clsAppDouble = (objPrice * 0.15).m_objRound45(0)
+        Dim objTotal As clsAppDouble = objPrice + 60 - objComm - (objComm * 0.05).m_objRound45(0)
+        Assert.Equal(1071.0, objTotal.m_dblGetRealValue())
+        Assert.True(objTotal = 1071)
+        Assert.True(objTotal > 1070.5 AndAlso 1072 > objTotal AndAlso objTotal <= objTotal + 0)
+        Assert.True(objTotal <> objComm AndAlso objComm < objTotal AndAlso objTotal >= 1071.0)
+        Assert.Equal(535.5, (objTotal / 2).m_dblGetRealValue())
+        Assert.Equal(2.0, (2142 / objTotal).m_dblGetRealValue())
+    End Sub
+
 End Class
