@@ -2106,11 +2106,8 @@ extErr:
     '　objList_P   As ListBox   -(I)コントロールオブジェクト
     Public Shared Function lngListGetSelCountGl(ByRef objList_P As Control) As Long
         On Error GoTo extErr
-        If TypeOf objList_P Is CheckedListBox Then
-            lngListGetSelCountGl = CType(objList_P, CheckedListBox).CheckedIndices.Count
-        Else
-            lngListGetSelCountGl = CType(objList_P, ListBox).SelectedIndices.Count
-        End If
+        Dim lngIdx() As Long = Nothing
+        lngListGetSelCountGl = lngListGetSelIndexGl(objList_P, lngIdx)
 
 extEnd:
         On Error Resume Next
