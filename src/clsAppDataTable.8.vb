@@ -179,7 +179,7 @@ Partial Public Class clsAppDataTable
 
                 ' Names in objExpNames that are not columns of this table are ignored. The kept
                 ' columns stay in this table's order.
-                If objExpNames.blnBinarySearch(Me.Columns(i).ColumnName) = False Then
+                If objExpNames.blnFind(Me.Columns(i).ColumnName) = False Then
                     objSelectFld.add(Me.Columns(i).ColumnName)
                 End If
 

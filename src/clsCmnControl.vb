@@ -1324,13 +1324,27 @@ extErr:
     Public Shared Sub moveCtlToRight(ByRef objContainer As Object, ByRef objCtl As Control, _
                                      ByVal lngRightPos As Long, Optional ByVal enmPosMethod As Object = "", _
                                      Optional ByVal blnJustMove As Boolean = True)
+        ' PPosition puts the right edge at lngRightPos; PDistance (and the default "") keeps
+        ' lngRightPos between it and the container's client right edge.
+        If Not POS_Method.PPosition.Equals(enmPosMethod) Then lngRightPos = objContainer.ClientSize.Width - lngRightPos
+        If blnJustMove Then
+            moveToRight(objCtl, lngRightPos)
+        Else
+            wideToRight(objCtl, lngRightPos)
+        End If
     End Sub
 
     Public Shared Sub moveCtlToBottom(ByRef objContainer As Object, ByRef objCtl As Control, _
                                      ByVal lngBottomPos As Long, _
                                      Optional ByVal enmPosMethod As POS_Method = POS_Method.PDistance, _
                                      Optional ByVal blnJustMove As Boolean = True)
-
+        ' The same as moveCtlToRight for the bottom edge.
+        If enmPosMethod = POS_Method.PDistance Then lngBottomPos = objContainer.ClientSize.Height - lngBottomPos
+        If blnJustMove Then
+            setBottom(objCtl, lngBottomPos)
+        Else
+            wideToBottom(objCtl, lngBottomPos)
+        End If
     End Sub
 
     Public Shared Sub moveCtlToBottom_Wide(ByRef objContainer As Object, _
@@ -1352,7 +1366,7 @@ extErr:
 
     Public Shared Sub moveCtlToLeft(ByRef objContainer As Object, ByRef objCtl As Control, _
                                      ByVal lngHDist As Long)
-
+        moveToLeft(objCtl, lngHDist)
     End Sub
 
     Public Shared Sub moveCtlToTop(ByRef objContainer As Object, _
@@ -1648,7 +1662,7 @@ extErr:
     '   blnAlignWidth As Boolean=False -(I)幅を合わせる
     Public Shared Sub subAlignCtlLeftUpward(ByRef ctlBase As Object, ByRef ctlObject As Control, ByVal intVInset As Integer, Optional ByVal blnAlignWidth As Boolean = False)
         With ctlObject
-            .Top = ctlBase.Top - ctlBase.Height - intVInset
+            .Top = ctlBase.Top - .Height - intVInset
             .Left = ctlBase.Left
             If blnAlignWidth Then
                 .Width = ctlBase.Width

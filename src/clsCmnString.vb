@@ -916,7 +916,7 @@ Public Class clsCmnString
         End If
 
         ' Only the first character is examined. Codes 48 to 57 are "0" to "9", and 46 is ".".
-        Dim intAsc As Integer = Asc(Left(strValue, 1))
+        Dim intAsc As Integer = AscW(Left(strValue, 1))
         If (48 <= intAsc) And (intAsc <= 57) Then
             Return True
         End If
@@ -1084,7 +1084,7 @@ Public Class clsCmnString
 
         ' Only the first character is examined. Codes 65 to 90 are "A" to "Z", and 97 to 122 are
         ' "a" to "z".
-        Dim intAsc As Integer = Asc(Left(strValue, 1))
+        Dim intAsc As Integer = AscW(Left(strValue, 1))
         If ((97 <= intAsc) And (intAsc <= 122)) Or _
             ((65 <= intAsc) And (intAsc <= 90)) Then
             Return True

@@ -110,6 +110,7 @@ Public Class DataTableTests
         Dim objExcept As clsAppDataTable = objTable.objCreateTable_ExceptField({"Name", "Qty"}, "Exc", objErr)
         Assert.Equal({"Code", "Price"}, objExcept.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
         Assert.Equal("Exc", objExcept.TableName)
+        Assert.Equal({"Price"}, objTable.objCreateTable_ExceptField({"Qty", "Zz", "Name", "Code"}, "Exc2", objErr).Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
 
         Dim objUnique As clsAppDataTable = objTable.m_objCreateDataTable(Arr("Name"), "Names", True, objErr)
         Assert.Equal({"apple", "banana", "cherry", "date"}, objUnique.Rows.Cast(Of DataRow)().Select(Function(r) r("Name").ToString()).OrderBy(Function(s) s))

@@ -141,6 +141,7 @@ Public Class HelperTests
         Assert.True(clsCmnString.blnIsNumericHalfString("", False, True))
         Assert.True(clsCmnString.blnIsAlphaHalfString("abZ"))
         Assert.False(clsCmnString.blnIsAlphaHalfString("ab1"))
+        Assert.Equal({False, False}, {clsCmnString.blnIsAlphaHalfString("ａｂｃ"), clsCmnString.blnIsNumericHalf("１", False)})
         Assert.True(clsCmnString.blnIsOnlyCharOf("+12.5", "+-0123456789."))
         Assert.False(clsCmnString.m_blnIsOnlyCharOf("12a", "0123456789"))
         Assert.Equal(2, clsCmnString.m_intGetCharCount("a.b.c", "."))

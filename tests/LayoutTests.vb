@@ -96,6 +96,13 @@ Public Class LayoutTests
         clsCmnControl.wideToRight(objOther, 150)
         Assert.Equal(76, objOther.Width)
         Assert.Equal(150, clsCmnControl.getRight(objBase))
+        objOther.Height = 20
+        clsCmnControl.subAlignCtlLeftUpward(objBase, objOther, 5)
+        Assert.Equal(New Point(100, -15), objOther.Location)
+
+        Dim btnMove As New Button With {.Size = New Size(75, 23)}
+        clsCmnControl.moveCtlToRightBottom(New Panel With {.Size = New Size(300, 200)}, btnMove, 10, 20)
+        Assert.Equal(New Point(215, 157), btnMove.Location)
     End Sub
 
     <Fact>
