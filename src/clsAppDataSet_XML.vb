@@ -24,7 +24,7 @@ Public Class clsAppDataSet_XML
         Try
 
             Dim strDir = System.IO.Path.GetDirectoryName(strXMLPath)
-            If Not (System.IO.Directory.Exists(strDir)) Then
+            If strDir <> "" AndAlso Not (System.IO.Directory.Exists(strDir)) Then
                 System.IO.Directory.CreateDirectory(strDir)
             End If
 
@@ -183,11 +183,10 @@ Public Class clsAppDataSet_XML
             End If
 
             'Create a new table.
+            ' Only messages added by the constructor count as its failure.
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt
             Dim appDataTbl As clsAppDataTable = New clsAppDataTable(objDataTable, strNewTblName, objErrMsg)
-            ' m_getMsgCnt counts every message in objErrMsg, including any logged before this
-            ' method was called. So objErrMsg must be empty on entry, or this check reports
-            ' failure even when the constructor succeeded and the table is never added.
-            If objErrMsg.m_getMsgCnt > 0 Then
+            If objErrMsg.m_getMsgCnt > intMsgCnt Then
                 objErrMsg.m_addMsg("Returned error", "New clsAppDataTable()", CS_PROCEDURE_NAME, "clsAppDataSet_XML.vb")
                 Exit Try
             End If
@@ -250,11 +249,10 @@ Public Class clsAppDataSet_XML
             End If
 
             'Create a table.
+            ' Same rule as in m_objAddDataTable: only messages added by the constructor count.
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt
             appDataTable = New clsAppDataTable(strTableName, objErrMsg)
-            ' Same rule as in m_objAddDataTable: any message already in objErrMsg when this
-            ' method is entered makes this check fail, and the new table is disposed instead
-            ' of added.
-            If objErrMsg.m_getMsgCnt > 0 Then
+            If objErrMsg.m_getMsgCnt > intMsgCnt Then
                 objErrMsg.m_addMsg("Returned error", "New clsAppDataTable(" & strTableName & ")", CS_PROCEDURE_NAME, "clsAppDataSet_XML.vb")
                 Exit Try
             End If
@@ -522,6 +520,7 @@ Public Class clsAppDataSet_XML
             strSQL = strSQL & "Update " & strDbTblName & vbCrLf
             strSQL = strSQL & "Set    " & vbCrLf
 
+            Dim blnIsFirstFld As Boolean = True
             Dim objFldType As Type
             Dim lngF As Integer
             Dim strVal As String
@@ -553,8 +552,9 @@ Public Class clsAppDataSet_XML
                     strCmdPart = strSetFlds(lngF) & " = NULL"
                 End If
 
-                If (lngF = 0) Then
+                If (blnIsFirstFld) Then
                     strSQL = strSQL & strCmdPart & " " & vbCrLf
+                    blnIsFirstFld = False
                 Else
                     strSQL = strSQL & ", " & strCmdPart & " " & vbCrLf
                 End If
@@ -895,8 +895,8 @@ Public Class clsAppDataSet_XML
     ''' finalization.
     ''' </summary>
     Protected Overrides Overloads Sub Finalize()
-        Dispose(False)
         Debug.Assert(m_blnDisposed, "Dispose() wasn't called.")
+        Dispose(False)
         MyBase.Finalize()
     End Sub
 

@@ -366,6 +366,7 @@ Partial Public Class clsAppDataTable
 
         Const strThisMthd As String = "createPrimaryKey()"
         Dim bln_Success As Boolean = False
+        Dim a_OldKey() As DataColumn = Me.PrimaryKey
 
         Try
             Dim a_Col() As DataColumn
@@ -391,7 +392,8 @@ Partial Public Class clsAppDataTable
 
                 If a_Col.Length > 0 Then
                     ' Assigning PrimaryKey throws when existing rows hold duplicate or null values
-                    ' in these columns; the catch reports it and returns False.
+                    ' in these columns, after dropping the old key; the catch reports it, puts
+                    ' the old key back and returns False.
                     Me.PrimaryKey = a_Col
                 End If
             End If
@@ -402,6 +404,7 @@ Partial Public Class clsAppDataTable
                 objErrMsg.m_addMsg("clsAppDataTable : " & strThisMthd & " : Error[" & _
                     ex.Message & "]", "", "", "")
             End If
+            Me.PrimaryKey = a_OldKey
         End Try
 
         Return bln_Success

@@ -155,7 +155,7 @@ Public Class clsAppDouble
       ' The Select below sets curCutPoint only for 0 to 8. Any other value would leave it at
       ' zero, and then every value would round up.
       If intCutNum < 0 OrElse intCutNum > 8 Then
-         Return Convert.ToDouble(curDecimalPortion)
+         Return Convert.ToDouble(curDecimalPortion * intSign)
       End If
 
       ' Shifts the rounding position to the units digit. A large intDigits can overflow Decimal

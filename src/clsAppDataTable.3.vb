@@ -117,11 +117,10 @@ Partial Public Class clsAppDataTable
             If IsNothing(drRows) Then
                 Exit Function
             Else
+                ' Only messages added by the constructor count as its failure.
+                Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt
                 m_objCreateDataTable = New clsAppDataTable(drRows, strTableName, Me, objErrMsg)
-                ' m_getMsgCnt counts every message in the box, including any present before
-                ' this call, so the box passed in must start empty or a successful build is
-                ' reported as a failure and the new table is disposed.
-                If objErrMsg.m_getMsgCnt > 0 Then
+                If objErrMsg.m_getMsgCnt > intMsgCnt Then
                     Call objErrMsg.m_addMsg("Returned error", "New clsAppDataTable()", _
                                             strFncNam, "clsAppDataTable.vb")
                     Exit Function
@@ -234,10 +233,10 @@ Partial Public Class clsAppDataTable
         m_objCreateDataTable = getClone()
         m_objCreateDataTable.TableName = strNewTableName
         For i = 0 To strColNameArr.Length - 1
-            ' If any requested name is not a column, the clone made above is returned under
-            ' the new name instead of a column subset, and nothing is recorded because this
-            ' overload takes no message box.
+            ' If any requested name is not a column, Nothing is returned, as this overload takes
+            ' no message box.
             If Not Me.Columns.Contains(strColNameArr(i)) Then
+                m_objCreateDataTable = Nothing
                 Exit Function
             End If
         Next i

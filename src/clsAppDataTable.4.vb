@@ -395,6 +395,7 @@ Partial Public Class clsAppDataTable
     Const conThisMethod As String = "m_objBinarySearch()"
     Dim blnFound As Boolean = False
     Dim objRowComp As clsRowCompare = Nothing
+    Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt()
 
     Try
       If IsNothing(rowCompare) = True Or IsNothing(rowCompArr) = True Then
@@ -410,7 +411,7 @@ Partial Public Class clsAppDataTable
       objRowComp = m_objBinarySearch(rowCompare, rowCompArr, 0, rowCompArr.Length - 1, intFoundOrder, _
                                      objErrMsg)
 
-      If IsNothing(objRowComp) = True And objErrMsg.m_getMsgCnt() > 0 Then
+      If IsNothing(objRowComp) = True And objErrMsg.m_getMsgCnt() > intMsgCnt Then
         Call objErrMsg.m_addMsg( _
               "Returned error", _
               "m_objBinarySearch(rowCompare, rowCompArr, 0, rowCompArr.Length - 1, intFoundOrder, objErrMsg)", _
@@ -456,6 +457,7 @@ Partial Public Class clsAppDataTable
     Dim intRangeTo As Integer
     Dim intOrder As Integer
     Dim intOrder_this As Integer
+    Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt()
 
     Try
       If IsNothing(rowCompare) = True Or IsNothing(rowCompArr) = True Then
@@ -475,9 +477,8 @@ Partial Public Class clsAppDataTable
                                      objErrMsg)
 
       If IsNothing(objRowComp) = True Then
-        ' A miss is told apart from a failure only by objErrMsg holding a message, so objErrMsg
-        ' should be empty on entry to any m_objBinarySearch overload.
-        If objErrMsg.m_getMsgCnt() > 0 Then
+        ' A miss is told apart from a failure only by a message added to objErrMsg.
+        If objErrMsg.m_getMsgCnt() > intMsgCnt Then
           Call objErrMsg.m_addMsg( _
                 "Returned error", _
                 "m_objBinarySearch(rowCompare, rowCompArr, intFound, objErrMsg)", _
@@ -502,7 +503,7 @@ Partial Public Class clsAppDataTable
         objRowComp = m_objBinarySearch(rowCompare, rowCompArr, 0, intRangeTo, intRetFr, _
                                        objErrMsg)
         If IsNothing(objRowComp) = True Then
-          If objErrMsg.m_getMsgCnt() > 0 Then
+          If objErrMsg.m_getMsgCnt() > intMsgCnt Then
             Call objErrMsg.m_addMsg( _
                   "Returned error", _
                   "m_objBinarySearch(rowCompare, rowCompArr, 0, intRangeTo, intRetFr, objErrMsg)", _
@@ -520,7 +521,7 @@ Partial Public Class clsAppDataTable
         objRowComp = m_objBinarySearch(rowCompare, rowCompArr, intRangeFr, rowCompArr.Length - 1, intRetTo, _
                                        objErrMsg)
         If IsNothing(objRowComp) = True Then
-          If objErrMsg.m_getMsgCnt() > 0 Then
+          If objErrMsg.m_getMsgCnt() > intMsgCnt Then
             Call objErrMsg.m_addMsg( _
                   "Returned error", _
                   "m_objBinarySearch(rowCompare, rowCompArr, intRangeFr, rowCompArr.Length - 1, intRetTo, objErrMsg)", _
@@ -645,9 +646,11 @@ Partial Public Class clsAppDataTable
         End If
       End If
 
-      '   Sort
+      '   Sort; the unsorted copy is no longer needed afterwards.
+      Dim objTbl_Unsorted As clsAppDataTable = objTbl_Copy
       objTbl_Copy = objTbl_Copy.m_objCreateSortedTable(objFldKeys, objSortAscend, objNullLowest, strTableName, _
                                                        objErrMsg)
+      objTbl_Unsorted.Dispose()
       If IsNothing(objTbl_Copy) = True Then
         Call objErrMsg.m_addMsg( _
               "Returned error", "objTbl_Sorted.m_objCreateSortedTable()", conThisMethod, "clsAppDataTable.vb")

@@ -45,9 +45,8 @@ Partial Public Class clsAppDataTable
         rowCompTmp = arrRowComp(0)
         intCopySet = 1
         For intRowIndex = 1 To arrRowComp.Length - 1
-            ' Only the last kept element is compared, so equal rows are removed only where they
-            ' sit next to each other in arrRowComp. For example, A, A, B, B, C keeps 3 rows, while
-            ' A, B, A would keep all 3.
+            ' arrRowComp comes back sorted, so equal rows sit next to each other and comparing
+            ' with the last kept element removes them all. For example, A, B, A keeps A, B.
             If rowCompTmp <> arrRowComp(intRowIndex) Then
                 rowCompTmp = arrRowComp(intRowIndex)
                 arrUniqRow(intCopySet) = arrRowComp(intRowIndex).getDataRow()
@@ -260,6 +259,9 @@ Partial Public Class clsAppDataTable
             Next
 
         Catch exErr As Exception
+            ' A schema that could not be built gives no table.
+            m_objGetJoinTableEx_All = Nothing
+            Exit Function
         End Try
 
         'Verify Maitate and Substate Fields
@@ -358,6 +360,8 @@ Partial Public Class clsAppDataTable
                 Next
             Next
         Catch exErr As Exception
+            ' A partly joined table is not handed out.
+            m_objGetJoinTableEx_All = Nothing
         End Try
     End Function
 
@@ -393,6 +397,11 @@ Partial Public Class clsAppDataTable
                         obj_Col_Array.add(stcMaiTable.m_strKeyField(Idx))
                     End If
                 Next
+                ' Rows are filtered before the projection, which may drop the filter fields.
+                If (stcMaiTable.m_strFltrFlds.Length > 0) And (stcMaiTable.m_strFltrVals.Length > 0) Then
+                    MaiDataTable = MaiDataTable.getSubDataRows(stcMaiTable.m_strFltrFlds, stcMaiTable.m_strFltrVals, "", True)
+                    stcMaiTable.m_strFltrFlds = New String() {}
+                End If
                 MaiDataTable = MaiDataTable.m_objCreateDataTable(obj_Col_Array.getStrArray(""), "", True)
             End If
 
@@ -408,6 +417,10 @@ Partial Public Class clsAppDataTable
                         obj_Col_Array2.add(stcSubTable.m_strKeyField(Idx))
                     End If
                 Next
+                If (stcSubTable.m_strFltrFlds.Length > 0) And (stcSubTable.m_strFltrVals.Length > 0) Then
+                    SubDataTable = SubDataTable.getSubDataRows(stcSubTable.m_strFltrFlds, stcSubTable.m_strFltrVals, "", True)
+                    stcSubTable.m_strFltrFlds = New String() {}
+                End If
                 SubDataTable = SubDataTable.m_objCreateDataTable(obj_Col_Array2.getStrArray(""), "", True)
             End If
 
@@ -901,9 +914,7 @@ Partial Public Class clsAppDataTable
 
             m_fn_status = True
         Catch expErr As Exception
-            If Not IsNothing(strErrMsg) Then
-                strErrMsg = expErr.Message
-            End If
+            strErrMsg = expErr.Message
         Finally
             ' On failure the result is Nothing, and strErrMsg is prefixed with the class and
             ' method name.

@@ -228,11 +228,10 @@ nxt_ii:
                         Optional ByVal intDecimal As Integer = 0) As String
 
         Dim oVal As Object = getObject(iCol, blnDispErr)
-        ' The decimal format applies only to the three numeric column types. VB "And" does not
-        ' short-circuit, so Columns(iCol) is evaluated even when intDecimal is 0. iCol must be a
-        ' valid column index for this call, although getObject itself tolerates an out-of-range
-        ' index.
-        If intDecimal > 0 And (Columns(iCol).DataType Is DataType_double() Or Columns(iCol).DataType Is DataType_integer() Or Columns(iCol).DataType Is DataType_smallint()) Then
+        ' The decimal format applies only to the three numeric column types. Columns(iCol) is
+        ' evaluated only when intDecimal is above 0, so with 0 an out-of-range index gives sDef,
+        ' as getObject tolerates it.
+        If intDecimal > 0 AndAlso (Columns(iCol).DataType Is DataType_double() Or Columns(iCol).DataType Is DataType_integer() Or Columns(iCol).DataType Is DataType_smallint()) Then
             Dim strFormat As String
             ' The format has one digit before the point and exactly intDecimal after it. For
             ' example, intDecimal = 2 gives "#0.00", so 3.14159 becomes "3.14", 0.5 becomes "0.50"
@@ -263,9 +262,9 @@ nxt_ii:
                         Optional ByVal intDecimal As Integer = 0) As String
 
         Dim oVal As Object = getObject(sCol, blnDispErr)
-        ' Columns(sCol) is evaluated regardless of intDecimal. sCol must name an existing column,
-        ' or reading DataType fails.
-        If intDecimal > 0 And (Columns(sCol).DataType Is DataType_double() Or Columns(sCol).DataType Is DataType_integer() Or Columns(sCol).DataType Is DataType_smallint()) Then
+        ' Columns(sCol) is evaluated only when intDecimal is above 0, so an unknown sCol then gives
+        ' sDef, as getObject does.
+        If intDecimal > 0 AndAlso (Columns(sCol).DataType Is DataType_double() Or Columns(sCol).DataType Is DataType_integer() Or Columns(sCol).DataType Is DataType_smallint()) Then
             Dim strFormat As String
             strFormat = "#0." & StrDup(intDecimal, "0")
             If IsDBNull(oVal) Then

@@ -480,7 +480,8 @@ Partial Public Class clsAppDataTable
     End Function
 
     ''' <summary>
-    ''' Builds a row with each value converted to its column's type.
+    ''' Builds a row with each value converted to its column's type. Nothing when a value cannot be
+    ''' stored.
     ''' </summary>
     Public Function makeRecord(ByVal field_name() As String, ByVal field_vals() As Object) As System.Data.DataRow
         Dim data_row As System.Data.DataRow
@@ -521,6 +522,8 @@ Partial Public Class clsAppDataTable
             Next
         Catch ex As Exception
             intErr = 0
+            ' A row that could not be filled completely is not handed out.
+            data_row = Nothing
         End Try
 
         Return data_row
@@ -627,7 +630,9 @@ Partial Public Class clsAppDataTable
 
             Me.Rows.Add(data_row_add)
         Catch ex As Exception
-
+            ' A Sub has no result, so the caller learns of a row that was not added from the
+            ' exception itself.
+            Throw
         End Try
     End Sub
 
@@ -637,12 +642,11 @@ Partial Public Class clsAppDataTable
 
         Try
             For intI = 0 To data_row.Length - 1
-                ' Each call catches its own errors. A failing row is skipped silently and the loop
-                ' goes on with the next one.
+                ' A failing row stops the loop; the rows before it stay added.
                 record_add_contains_field(objTbl_Base, data_row(intI))
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -715,12 +719,11 @@ Partial Public Class clsAppDataTable
                 Exit Try
             End If
 
+            ' Only messages added by the select count as its failure.
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt
             objDataRows = objCreateDataRows(strFilter, objErrMsg)
 
-            ' This counts every message in objErrMsg, including any the caller added before this
-            ' call. A box that already holds messages makes this method return an empty array even
-            ' when the select succeeded.
-            If objErrMsg.m_getMsgCnt > 0 Then
+            If objErrMsg.m_getMsgCnt > intMsgCnt Then
                 objErrMsg.m_addMsg("Returned error : ", "Me.objCreateDataRows(strFilter)", strProc, "clsAppDataTable.vb")
                 Exit Try
             End If

@@ -576,11 +576,10 @@ Partial Public Class clsAppDataTable
             Dim objFldKey As New clsObjectArray(50, 5)
 
             objFldKey.add(strFldKey)
+            ' Success is judged by the messages that the sort adds to the collector.
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt()
             objDataRowArr = Me.objCreateSortedDataRows(objFldKey, blnSortAsc, objErrMsg)
-            ' Success is judged by the collector's total count. A collector that already holds
-            ' messages from earlier calls makes this return an empty array even when the sort
-            ' worked.
-            If objErrMsg.m_getMsgCnt() > 0 Then Exit Try
+            If objErrMsg.m_getMsgCnt() > intMsgCnt Then Exit Try
 
             blnSuccess = True
         Catch ex As Exception

@@ -317,6 +317,11 @@ Partial Public Class clsAppDataTable
                     End If
                 Next
 
+                ' Rows are filtered before the projection, which may drop the filter fields.
+                If (stcMaiTable.m_strFltrFlds.Length > 0) And (stcMaiTable.m_strFltrVals.Length > 0) Then
+                    dtMainTable = dtMainTable.getSubDataRows(stcMaiTable.m_strFltrFlds, stcMaiTable.m_strFltrVals, "", True)
+                    stcMaiTable.m_strFltrFlds = New String() {}
+                End If
                 dtMainTable = dtMainTable.getSubDataColumns(objArrMainColumns.getStrArray(""), "", True, False)
 
 #End Region
@@ -340,6 +345,10 @@ Partial Public Class clsAppDataTable
                     End If
                 Next
 
+                If (stcSubTable.m_strFltrFlds.Length > 0) And (stcSubTable.m_strFltrVals.Length > 0) Then
+                    dtSubTable = dtSubTable.getSubDataRows(stcSubTable.m_strFltrFlds, stcSubTable.m_strFltrVals, "", True)
+                    stcSubTable.m_strFltrFlds = New String() {}
+                End If
                 dtSubTable = dtSubTable.getSubDataColumns(objArrSubColumns.getStrArray(""), "", True, False)
 
 #End Region
@@ -774,6 +783,9 @@ Partial Public Class clsAppDataTable
                     End If
                 Next
 
+                ' Rows are filtered before the projection, which may drop the filter's fields.
+                dtMainTable = dtMainTable.getSubDataRows(stcMaiTable.m_strFilter, True)
+                stcMaiTable.m_strFilter = ""
                 dtMainTable = dtMainTable.getSubDataColumns(objArrMainColumns.getStrArray(""), "", True, False)
 
 #End Region
@@ -797,6 +809,8 @@ Partial Public Class clsAppDataTable
                     End If
                 Next
 
+                dtSubTable = dtSubTable.getSubDataRows(stcSubTable.m_strFilter, True)
+                stcSubTable.m_strFilter = ""
                 dtSubTable = dtSubTable.getSubDataColumns(objArrSubColumns.getStrArray(""), "", True, False)
 
 #End Region

@@ -243,11 +243,10 @@ Partial Public Class clsAppDataTable
                 Exit Try
             End If
 
+            ' Failure is detected by the messages the constructor adds to objErrMsg.
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt
             objData = New clsAppDataTable(objDataRows, strTblName, Me, objErrMsg)
-            ' Failure is detected by the message count, so any message already in objErrMsg before
-            ' this call also makes this method dispose the new table and return Nothing. Pass a
-            ' collector that holds no messages.
-            If objErrMsg.m_getMsgCnt > 0 Then
+            If objErrMsg.m_getMsgCnt > intMsgCnt Then
                 objErrMsg.m_addMsg("Returned error", "New clsAppDataTable()", str_proc_name, "clsAppDataTable.vb")
                 Exit Try
             End If
@@ -371,9 +370,9 @@ Partial Public Class clsAppDataTable
                 Rows.Add(objPrepareRow)
             Next 'rowcnt
         Catch ex As Exception
-            ' Exceptions are dropped without a report, so a failure leaves a table that may hold
-            ' only part of the rows.
-            Exit Try
+            ' This constructor takes no message box, so a table that would hold only part of the
+            ' rows is reported by the exception itself.
+            Throw
         End Try
     End Sub
 
@@ -411,9 +410,8 @@ Partial Public Class clsAppDataTable
                 Rows.Add(objNewRow)
             Next 'objOrgRow
         Catch ex As Exception
-            ' As in the overload above, errors are not reported and the table may be partly
-            ' filled.
-            Exit Try
+            ' As in the overload above, the exception goes to the caller.
+            Throw
         End Try
     End Sub
 
@@ -598,6 +596,7 @@ Partial Public Class clsAppDataTable
         Dim str_proc_name As String = "m_blnPrimaryKey_Create()"
         Dim blnReturn As Boolean = False
         Dim objDataColumn() As DataColumn
+        Dim objOldPrKey() As DataColumn = PrimaryKey
         Dim cnt As Integer
         Try
             ReDim objDataColumn(objPrKeyField.Length - 1)
@@ -626,8 +625,7 @@ Partial Public Class clsAppDataTable
             '-----------------------------------
             With Me
                 ' Assigning the key throws if existing rows hold duplicates or nulls in these
-                ' columns. The old key is already released by then, so on that failure the table
-                ' is left without a key.
+                ' columns. The old key is already released by then, so the catch puts it back.
                 .PrimaryKey = objDataColumn
             End With
             '-----------------------------------
@@ -639,6 +637,7 @@ Partial Public Class clsAppDataTable
                 , str_proc_name _
                 , CS_CLASS_NAME _
                 )
+            PrimaryKey = objOldPrKey
             Exit Try
         End Try
         Return blnReturn
@@ -656,6 +655,7 @@ Partial Public Class clsAppDataTable
         Dim str_proc_name As String = "m_blnSetPrimaryKey(ByVal objPrKeyField As Object, ...)"
         Dim blnReturn As Boolean = False
         Dim objDataColumn() As DataColumn
+        Dim objOldPrKey() As DataColumn = PrimaryKey
         Try
             If Not Columns.Contains(clsCmnObject.getString_Trim_Non(objPrKeyField, "")) Then
                 objErrMsg.m_addMsg( _
@@ -676,7 +676,8 @@ Partial Public Class clsAppDataTable
             With Me
                 objDataColumn(0) = .Columns(clsCmnObject.getString_Trim_Non(objPrKeyField, ""))
                 ' The new key replaces any existing one directly. The old key columns are not
-                ' passed through m_blnPrimaryKey_Release here.
+                ' passed through m_blnPrimaryKey_Release here; a failed assignment drops the old
+                ' key, and the catch puts it back.
                 If blnSetPrKey Then
                     .PrimaryKey = objDataColumn
                 Else
@@ -692,6 +693,7 @@ Partial Public Class clsAppDataTable
                 , str_proc_name _
                 , CS_CLASS_NAME _
                 )
+            PrimaryKey = objOldPrKey
             Exit Try
         End Try
         Return blnReturn
@@ -709,6 +711,7 @@ Partial Public Class clsAppDataTable
         Dim str_proc_name As String = "m_blnSetPrimaryKey()"
         Dim blnReturn As Boolean = False
         Dim objDataColumn() As DataColumn = Nothing
+        Dim objOldPrKey() As DataColumn = PrimaryKey
         Dim cnt As Integer
         Try
             ReDim objDataColumn(objPrKeyField.Length - 1)
@@ -755,8 +758,8 @@ Partial Public Class clsAppDataTable
                 )
         Finally
             Try
-                ' On any failure the whole primary key is cleared, not restored. A single unknown
-                ' field name leaves the table with no key at all.
+                ' On any failure the key is cleared and the columns freed, then the key the table
+                ' had before is put back below.
                 If Not blnReturn Then
                     PrimaryKey = Nothing
                     If IsNothing(objDataColumn) = False Then
@@ -771,6 +774,7 @@ Partial Public Class clsAppDataTable
                 End If
             Catch ex As Exception
             End Try
+            If Not blnReturn Then PrimaryKey = objOldPrKey
         End Try
         Return blnReturn
     End Function

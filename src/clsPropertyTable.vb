@@ -359,7 +359,7 @@ Public Class clsPropertyTable
 
       'マスター系テーブルから項目に代入
       If m_blnGetDataFromPropertyTable() = False Then
-        m_blnReadXML = True
+        blnResult = True
         GoTo Finish
       End If
 

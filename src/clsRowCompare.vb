@@ -150,9 +150,8 @@ Partial Public Class clsAppDataTable
         End Function
 
         ''' <summary>
-        ''' objErrMsg must hold no messages on entry; otherwise the count check after the first row
-        ''' treats an earlier message as a failure. A failure on any row discards the whole array
-        ''' and returns Nothing.
+        ''' Only messages added while a row is wrapped count as a failure. A failure on any row
+        ''' discards the whole array and returns Nothing.
         ''' </summary>
         Private Shared Function m_objCreateRowCompareArray( _
             ByVal objDataRows() As System.Data.DataRow _
@@ -165,6 +164,7 @@ Partial Public Class clsAppDataTable
             m_objCreateRowCompareArray = Nothing
 
             Dim row_compare_arr() As clsRowCompare = Nothing
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt()
 
             Dim blnRetCd As Boolean = False
             Try
@@ -190,7 +190,7 @@ Partial Public Class clsAppDataTable
                     , blnSortAscend _
                     , blnNullLowest _
                     , objErrMsg)
-                    If (objErrMsg.m_getMsgCnt() > 0) Then
+                    If (objErrMsg.m_getMsgCnt() > intMsgCnt) Then
                         objErrMsg.m_addMsg("Returned error ", "New clsRowCompare( DataRow )", strCurrent_function, CS_CLASS_NAME & ".vb")
                         Exit Try
                     End If
@@ -271,8 +271,7 @@ Partial Public Class clsAppDataTable
         End Function
 
         ''' <summary>
-        ''' Same rules as the DataRow() overload, taking rows in table.Rows order. objErrMsg must
-        ''' likewise start empty.
+        ''' Same rules as the DataRow() overload, taking rows in table.Rows order.
         ''' </summary>
         Private Shared Function m_objCreateRowCompareArray( _
             ByVal table As clsAppDataTable _
@@ -286,6 +285,7 @@ Partial Public Class clsAppDataTable
             m_objCreateRowCompareArray = Nothing
 
             Dim row_compare_arr() As clsRowCompare = Nothing
+            Dim intMsgCnt As Integer = objErrMsg.m_getMsgCnt()
 
             Dim blnRetCd As Boolean = False
             Try
@@ -312,7 +312,7 @@ Partial Public Class clsAppDataTable
                         , blnSortAscend _
                         , blnNullLowest _
                         , objErrMsg)
-                        If (objErrMsg.m_getMsgCnt() > 0) Then
+                        If (objErrMsg.m_getMsgCnt() > intMsgCnt) Then
                             objErrMsg.m_addMsg("Returned error ", "New clsRowCompare( DataRow )", strCurrent_function, CS_CLASS_NAME & ".vb")
                             Exit Try
                         End If

@@ -34,6 +34,16 @@ Public Class DataSetXmlTests
         Assert.Equal(GetType(Integer), objTable.Columns("Qty").DataType)
         Assert.Equal({"A1|3", "B2|7"}, objTable.Rows.Cast(Of DataRow)().Select(Function(r) r("Code").ToString() & "|" & r("Qty").ToString()))
         Assert.Equal(0, objErr.m_getMsgCnt())
+
+        ' A plain file name is written to the current folder.
+        Dim strCurrent As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = IO.Path.GetDirectoryName(strFile)
+        Try
+            Assert.True(objSet.m_blnWriteXML("plain.xml"))
+        Finally
+            Environment.CurrentDirectory = strCurrent
+        End Try
+        Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(strFile), "plain.xml")))
     End Sub
 
     <Fact>

@@ -87,6 +87,10 @@ Public Class DataTableTests
         Assert.False(objTable.record_add({"Code", "Name"}, {"A1", "again"}))
         Assert.False(objTable.createPrimaryKey(Arr("Name"), objErr))
         Assert.Equal(1, objErr.m_getMsgCnt())
+        ' A key that cannot be set leaves the table's key as it was.
+        Assert.False(objTable.m_blnSetPrimaryKey(Arr("Code", "Nope"), True, objErr))
+        Assert.False(objTable.m_blnPrimaryKey_Create(Arr("Name"), objErr))
+        Assert.Equal("Code", objTable.PrimaryKey.Single().ColumnName)
 
         Dim objOther As clsAppDataTable = Stock()
         Assert.True(objOther.m_blnPrimaryKey_Create(Arr("Code"), objErr))
@@ -196,6 +200,24 @@ Public Class DataTableTests
         Assert.Null(New clsAppDataTable("Empty").m_objGetDataRow_Last())
     End Sub
 
+    <Fact>
+    Public Sub L5_MessagesAlreadyInTheBoxDoNotFailAGoodCall()
+        Dim objErr As New clsMessageBox
+        objErr.m_addMsg("earlier", "", "", "")
+        Dim objTable As clsAppDataTable = Stock()
+
+        Assert.Equal({"A1", "E5"}, SortedCodes(objTable.m_objCreateDataTable(Arr("Name"), Arr("apple"), "", True, "Apples", objErr).Rows.Cast(Of DataRow)()))
+        Assert.Equal({"A1", "E5"}, SortedCodes(objTable.objCreateDataRows({"Name"}, {"apple"}, "", True, objErr)))
+        Assert.Equal({"E5", "D4", "C3", "B2", "A1"}, Codes(objTable.objCreateSortedDataRows("Code", False, objErr)))
+        Assert.Equal(5, clsAppDataTable.clsRowCompare.m_objCreateRowCompareArray(objTable.Select(), Arr("Code"), Nothing, Nothing, objErr).Length)
+        Dim objSorted As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Code"}, True)
+        Dim objX0 As clsAppDataTable.clsRowCompare = clsAppDataTable.clsRowCompare.createRowCompareArray(Orders().Rows(1), Arr("Code"))
+        Dim intFr, intTo As Integer
+        Assert.Empty(clsAppDataTable.m_objBinarySearch(objX0, objSorted, intFr, intTo, objErr))
+        Assert.NotNull(New clsAppDataSet_XML("Stock").m_objGetNewDataTable("Items", objErr))
+        Assert.Equal(1, objErr.m_getMsgCnt())
+    End Sub
+
     '---------------------------------------------------------------- L6 edits
     <Fact>
     Public Sub L6_RowsAreInsertedFromListsRowsAndCollections()
@@ -288,6 +310,12 @@ Public Class DataTableTests
         Assert.Contains("has not such a field( Qty )", strErr)
         Assert.True(objNames.record_add(Arr("Code"), Arr("Q7")))
         Assert.Equal(4, objNames.Rows.Count)
+
+        ' A row the table refuses is reported, not dropped.
+        Assert.True(objNames.createPrimaryKey({"Code"}))
+        Assert.Throws(Of ConstraintException)(Sub() objNames.record_add_contains_field(objTable, objTable.Rows(0)))
+        Assert.Throws(Of ConstraintException)(Sub() objNames.record_add_contains_field(objTable, {objTable.Rows(3), objTable.Rows(1)}))
+        Assert.Equal(5, objNames.Rows.Count)
     End Sub
 
     '---------------------------------------------------------------- L7 sort and search
@@ -426,6 +454,12 @@ Public Class DataTableTests
         stcSub.m_strFltrVals = {"7"}
         Assert.Equal({"4"}, objTable.m_objGetJoinTableEx_All(stcMain, stcSub, Orders(), "F").Rows.Cast(Of DataRow)().Select(Function(r) r("OrderNo").ToString()))
         Assert.Equal(1, objTable.m_objGetJoinTableEx(stcMain, stcSub, Orders(), "F2").Rows.Count)
+        ' The filter field need not be among the chosen columns.
+        Assert.Equal({"4"}, objTable.makeJointTableEx(stcMain, stcSub, Orders(), "F3", {"Name", "OrderNo"}).Rows.Cast(Of DataRow)().Select(Function(r) r("OrderNo").ToString()))
+        Assert.Equal(1, objTable.m_objGetJoinTableEx(stcMain, stcSub, Orders(), "F4", {"Name", "OrderNo"}).Rows.Count)
+        Dim stcMainF As New clsAppDataTable.STC_JOINT_TABLE With {.m_strKeyField = {"Code"}, .m_strFilter = "[Name] = 'banana'"}
+        Dim stcSubF As New clsAppDataTable.STC_JOINT_TABLE With {.m_strKeyField = {"Code"}, .m_strFilter = ""}
+        Assert.Equal(2, objTable.makeJointTableEx(stcMainF, stcSubF, Orders(), "F5", {"OrderNo"}).Rows.Count)
 
         Dim stcMainW As New clsAppDataTable.STC_JOINT_TABLE_WEX(0)
         Dim stcSubW As New clsAppDataTable.STC_JOINT_TABLE_WEX(0)
