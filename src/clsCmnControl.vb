@@ -201,8 +201,8 @@ Public Class clsCmnControl
     Public Shared Sub alignFormCenter(ByRef frm As Form)
 
 
-        ' Only the working area's Size is used, so the computed position is measured from the
-        ' point 0,0.
+        ' The position is measured from the working area's own corner, which a taskbar docked at
+        ' the top or left moves away from the point 0,0.
         Dim resolution As Size = My.Computer.Screen.WorkingArea.Size
         ' The / operator yields a Double, and the implicit conversion to Integer rounds ties
         ' to even. A 1920-wide area with an 801-wide form gives 960 - 400.5 = 559.5, stored as
@@ -210,7 +210,7 @@ Public Class clsCmnControl
         Dim left As Integer = resolution.Width / 2 - frm.Size.Width / 2
         Dim top As Integer = resolution.Height / 2 - frm.Size.Height / 2
         'フォームの位置をディスプレイの中央に設定
-        frm.Location = New Point(left, top)
+        frm.Location = New Point(left, top) + CType(My.Computer.Screen.WorkingArea.Location, Size)
 
     End Sub
 
@@ -1498,9 +1498,8 @@ extErr:
             Else
                 .Caption = strCaption
             End If
-            .Font.Name = strFontName
-            .Font.Size = intFontSize
-            .Font.Bold = blnFontBold
+            ' A Font cannot be changed in place, so a new one replaces it.
+            .Font = New Font(strFontName, intFontSize, If(blnFontBold <> 0, FontStyle.Bold, FontStyle.Regular))
         End With
     End Sub
 

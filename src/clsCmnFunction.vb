@@ -21,6 +21,7 @@ Public Class clsCmnFunction
         Dim intDataCnt As Integer
         Dim strAbsolute As String
         Dim lngLen As Integer
+        Dim dblSign As Double = 1
 
         dblReturn = dblDef
 
@@ -38,6 +39,11 @@ Public Class clsCmnFunction
             objFraction = Replace(objFraction, ChrW(12288), "") ' 2/11/21 add replace process
 
             strAbsolute = clsCmnString.m_strGetValidString(clsCmnObject.m_strGetString(objFraction, ""))
+            ' A leading minus sign applies to the whole value: "-1 1/2" gives -1.5.
+            If Left(strAbsolute, 1) = "-" Then
+                dblSign = -1
+                strAbsolute = Mid(strAbsolute, 2)
+            End If
             strData = Split(strAbsolute, "/")
             intDataCnt = strData.Length
 
@@ -63,7 +69,7 @@ Public Class clsCmnFunction
                     dblNew = CDbl(clsCmnString.m_strGetValidString(strData(1)))
             End Select
 
-            dblReturn = dblNumerator + dblDenominator / dblNew
+            dblReturn = dblSign * (dblNumerator + dblDenominator / dblNew)
 
         Catch ex As Exception
         End Try
@@ -742,7 +748,8 @@ Public Class clsCmnFunction
                 ' Process Idを指定して、COM参照で作業を行うこと
 
                 Dim strFilePath = objFileSystem.strGetCombinedPath(strWorkDir, strFileName)
-                objProcess = Process.Start("Excel.exe", CStr(strFilePath))
+                ' The path is quoted so that spaces in it do not split it into several arguments.
+                objProcess = Process.Start("Excel.exe", """" & CStr(strFilePath) & """")
                 If IsNothing(objProcess) Then
                     Exit Try
                 End If
@@ -793,6 +800,7 @@ Public Class clsCmnFunction
         Catch ex As Exception
             Exit Try
         Finally
+            If Not IsNothing(objProcess) Then objProcess.Dispose()
             objProcess = Nothing
             objFileSystem = Nothing
         End Try

@@ -304,7 +304,12 @@ Public Class clsCmnObject
          m_blnSmallInt_Strict(objVal) Or
          m_blnByte_Strict(objVal) Or
          m_blnSingle_Strict(objVal) Then
-
+            ' NaN, infinity and values beyond the Decimal range do not convert.
+            Try
+               Dim dcmVal As Decimal = CDec(objVal)
+            Catch ex As Exception
+               blnRef = False
+            End Try
       ElseIf m_blnString_Strict(objVal) Then
             ' Decimal.Parse reads the text in the current culture and allows thousands separators,
             ' so strings like "1,000" pass here though m_blnDouble rejects them. Any parse failure

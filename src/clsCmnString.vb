@@ -882,12 +882,17 @@ Public Class clsCmnString
                 Exit Do
             End If
         Loop
+        ' Only the delimiter's first character was counted above; without the whole delimiter
+        ' the input comes back whole, as with no delimiter.
+        If intCount_Dlm = 0 Then
+            Return strValue
+        End If
 
         If blnIncludeLastDelm Then
             ''------------------------------------------------------------
             '' get ret value include last delimiter.
             ''------------------------------------------------------------
-            strRetVal = Left(strValue, intPosi)
+            strRetVal = Left(strValue, intPosi + Len(strDelm) - 1)
         Else
             ''------------------------------------------------------------
             '' get ret value except last delimiter.
@@ -1106,8 +1111,9 @@ Public Class clsCmnString
 
         Dim intIdx As Integer
 
-        If (blnAllowSpace And Len(strValue) = 0) Then
-            Return True
+        ' Empty text passes only when spaces are allowed, as in blnIsNumericHalfString.
+        If (Len(strValue) = 0) Then
+            Return blnAllowSpace
         End If
 
         ' As in blnIsNumericHalfString, each pass checks one character, from the end back to the
@@ -1190,10 +1196,10 @@ Public Class clsCmnString
                 ''======================================================================
                 strFormat = ""
                 ' One "###," group is added for every three integer digits beyond the first three,
-                ' so a comma pattern appears only when intPrmIntLen is 6 or more. Example:
-                ' intPrmIntLen 6 with two decimals gives "###,##0.00", which turns 1234.5 into
+                ' so a comma pattern appears when intPrmIntLen is 4 or more. Example:
+                ' intPrmIntLen 4 with two decimals gives "###,##0.00", which turns 1234.5 into
                 ' "1,234.50", length 8.
-                intKanmaAfterLen = intPrmIntLen \ 3 - 1
+                intKanmaAfterLen = (intPrmIntLen - 1) \ 3
                 For intLoop = 1 To intKanmaAfterLen
                     strFormat = strFormat & strKanmaPatt
                 Next
@@ -1262,15 +1268,19 @@ Public Class clsCmnString
     ''' <returns>When comment substring count is less than 1, only blank string is returned.</returns>
     Public Shared Function strGetWithoutComment(ByVal strSrc_P As String, ByVal strComment_P As String) As String
         Dim rStrArr() As String = {}
-        ' Line breaks are removed before the split, so everything after the first marker is
-        ' dropped, not only up to the end of its line. Example: "abc ' x" with "'" gives "abc".
-        Call subSplitStringGl(strSrc_P, strComment_P, rStrArr)
-        If VB.UBound(rStrArr) < 0 Then
-            Return ""
-        End If
+        ' Each line is cut on its own, so a comment runs only to its line feed. Example:
+        ' "abc ' x" CR LF "def" with "'" gives "abc" CR LF "def".
+        Dim strLines() As String = VB.Split(strSrc_P, vbCrLf)
+        For intLine As Integer = 0 To VB.UBound(strLines)
+            Call subSplitStringGl(strLines(intLine), strComment_P, rStrArr)
+            If VB.UBound(rStrArr) < 0 Then
+                Return ""
+            End If
 
-        ' Element 0 is the text before the first marker, already trimmed.
-        Return rStrArr(0)
+            ' Element 0 is the text before the first marker, already trimmed.
+            strLines(intLine) = rStrArr(0)
+        Next
+        Return VB.Join(strLines, vbCrLf)
     End Function
     ''' <summary>
     '''   String receptacle of global variable usability.
@@ -1328,6 +1338,10 @@ Public Class clsCmnString
         Catch ex As Exception
             Return wTemp
         End Try
+        ' A zero-length array has nothing to join.
+        If wMax < 0 Then
+            Return wTemp
+        End If
 
         ' Every element is trimmed before joining, starting from index 0. Example: {" a","b "}
         ' with "/" gives "a/b".

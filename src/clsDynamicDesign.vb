@@ -481,7 +481,8 @@ Partial Public Class clsDynamicDesign
                 intLeft = sizDsk.Width / 2.0# - .Size.Width / 2.0#
                 intTopm = sizDsk.Height / 2.0# - .Size.Height / 2.0#
 
-                .Location = New Point(intLeft, intTopm)
+                ' The working area may start after a taskbar docked at the top or left.
+                .Location = New Point(intLeft, intTopm) + CType(My.Computer.Screen.WorkingArea.Location, Size)
             End With
 
         End If

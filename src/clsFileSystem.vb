@@ -222,7 +222,7 @@ Public Class clsFileSystem
 
   End Function
 
-  Public Function strGetCombinedPath(objPath1 As clsObjectArray, objPath2 As clsObjectArray, Optional strErrMsg As String = Nothing) As String()
+  Public Function strGetCombinedPath(objPath1 As clsObjectArray, objPath2 As clsObjectArray, Optional ByRef strErrMsg As String = Nothing) As String()
 
     ' An empty array is returned for empty or mismatched inputs.
     Dim strComPath(-1) As String
@@ -344,7 +344,8 @@ Public Class clsFileSystem
       sDsks = System.IO.DriveInfo.GetDrives
 
       For Each dsk In sDsks
-        If dsk.Name = sDrvNm Then
+        ' Drive letters are compared without regard to case: "c:\" names drive "C:\".
+        If String.Equals(dsk.Name, sDrvNm, StringComparison.OrdinalIgnoreCase) Then
           blnDrvExists = True
           Exit Try
         End If

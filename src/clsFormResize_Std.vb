@@ -337,10 +337,12 @@ Public Class clsFormResize_Std
         ' Only one handler acts: SizeChanged when the constructor flag is False, ResizeEnd when it
         ' is True.
         If Not m_blnRun_OnResizeEnd Then
+            ' Checked outside the Try, so a nested call's return does not reach the Finally that
+            ' sets the flag again mid-update.
+            If Not Me.m_blnAllow_ResizeControls Then
+                Return
+            End If
             Try
-                If Not Me.m_blnAllow_ResizeControls Then
-                    Return
-                End If
                 ' Cleared before moving controls so that any SizeChanged raised during the update
                 ' does not start a nested rescale.
                 Me.m_blnAllow_ResizeControls = False
@@ -385,10 +387,10 @@ Public Class clsFormResize_Std
         Dim i_cnt As Integer
 
         If m_blnRun_OnResizeEnd Then
+            If Not Me.m_blnAllow_ResizeControls Then
+                Return
+            End If
             Try
-                If Not Me.m_blnAllow_ResizeControls Then
-                    Return
-                End If
                 ' Cleared for the duration of the update, as in the SizeChanged handler.
                 Me.m_blnAllow_ResizeControls = False
 

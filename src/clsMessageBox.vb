@@ -621,9 +621,9 @@ Public Class clsMessageBox
             '------------------------------------------------------------------------------------------------
             ' メッセージボックス
             '------------------------------------------------------------------------------------------------
+            ' A second call closes the earlier form first, so m_closeForm can reach every form.
+            m_closeForm()
             m_objMsgForm = New frmMsgBox
-            ' A second call replaces m_objMsgForm without closing the earlier form. m_closeForm
-            ' disposes only the form held here.
             m_objMsgForm.TopMost = True
 
             '------------------------------------------------------------------------------------------------

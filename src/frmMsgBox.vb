@@ -167,7 +167,7 @@ Partial Public Class frmMsgBox
             Dim intLeft As Integer = CInt(objScreenSize.Width / 2 - frm.Size.Width / 2)
             Dim intTop As Integer = CInt(objScreenSize.Height / 2 - frm.Size.Height / 2)
             With frm
-                .Location = New Drawing.Point(intLeft, intTop)
+                .Location = New Drawing.Point(intLeft, intTop) + CType(My.Computer.Screen.WorkingArea.Location, Drawing.Size)
             End With
         End Sub
     End Class
@@ -203,10 +203,11 @@ Partial Public Class frmMsgBox
         End Sub
 
         Private Sub m_evtForm_ResizeEnd(ByVal sender As Object, ByVal e As EventArgs) Handles m_evtForm.ResizeEnd
+            ' Checked outside the Try, so a nested call leaves without reaching the Finally.
+            If Not m_blnAllow_ResizeControls Then
+                Exit Sub
+            End If
             Try
-                If Not m_blnAllow_ResizeControls Then
-                    Exit Sub
-                End If
                 ' The flag is cleared while bounds are applied so that a nested call returns at
                 ' the check above.
                 m_blnAllow_ResizeControls = False
@@ -214,8 +215,6 @@ Partial Public Class frmMsgBox
             Catch ex As Exception
                 Dim objErr As Exception = ex
             Finally
-                ' Exit Sub inside the Try still runs this Finally, so the flag is True after every
-                ' call, including early exits.
                 m_blnAllow_ResizeControls = True
             End Try
         End Sub

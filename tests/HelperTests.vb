@@ -115,10 +115,12 @@ Public Class HelperTests
         Assert.Equal({"a", "b", "c"}, clsCmnString.getConcatStringArray({"a"}, {"b", "c"}))
         Assert.Equal("a/b", clsCmnString.strConcatStrArrayGl({" a", "b "}, "/"))
         Assert.Equal("", clsCmnString.strConcatStrArrayGl(Nothing, "/"))
+        Assert.Equal("", clsCmnString.strConcatStrArrayGl(New String() {}, "/"))
         Assert.Equal("a,b", clsCmnString.strSubstringByDelmCount("a,b,c", ",", 2, False))
         Assert.Equal("a,b,", clsCmnString.strSubstringByDelmCount("a,b,c", ",", 2, True))
         Assert.Equal("abc", clsCmnString.strSubstringByDelmCount("abc", ",", 1, False))
         Assert.Equal("abc", clsCmnString.strGetWithoutComment("abc ' x", "'"))
+        Assert.Equal("abc" & vbCrLf & "def", clsCmnString.strGetWithoutComment("abc ' x" & vbCrLf & "def", "'"))
     End Sub
 
     <Fact>
@@ -164,6 +166,7 @@ Public Class HelperTests
         Assert.Equal(8, clsCmnString.intEditComma("1234.5", 6, 2, True))
         Assert.Equal(7, clsCmnString.intEditComma("1234.5", 6, 2, False))
         Assert.Equal(3, clsCmnString.intEditComma("abc", 6, 2, True))
+        Assert.Equal(5, clsCmnString.intEditComma("1234", 4, 0, True))
         Assert.Equal("00012", clsCmnString.strCMPadChar("12", "0", 5, True))
         Assert.Equal("12  ", clsCmnString.strCMPadChar("12", " ", 4, False))
         Assert.Equal("123456", clsCmnString.strCMPadChar("123456", "0", 5, True))
@@ -258,6 +261,7 @@ Public Class HelperTests
     Public Sub L14_FractionsDatesAndSwaps()
         Assert.Equal(1.5, clsCmnFunction.dblFromFraction("1 1/2"))
         Assert.Equal(0.75, clsCmnFunction.dblFromFraction("3/4"))
+        Assert.Equal({-0.75, -1.5}, {clsCmnFunction.dblFromFraction("-3/4"), clsCmnFunction.dblFromFraction("-1 1/2")})
         Assert.Equal(2.0, clsCmnFunction.dblFromFraction("2"))
         Assert.Equal(-1.0, clsCmnFunction.dblFromFraction("x/2", -1.0))
         Assert.Equal(0.67, clsCmnFunction.dblFromFraction("2/3", 2))

@@ -103,6 +103,11 @@ Public Class LayoutTests
         Dim btnMove As New Button With {.Size = New Size(75, 23)}
         clsCmnControl.moveCtlToRightBottom(New Panel With {.Size = New Size(300, 200)}, btnMove, 10, 20)
         Assert.Equal(New Point(215, 157), btnMove.Location)
+
+        Dim objCaption As Object = New TextBox
+        clsCmnControl.subSetCtlCaption(objCaption, "abc", "Arial", 12, -1)
+        Dim txtCaption As TextBox = CType(objCaption, TextBox)
+        Assert.Equal({"abc", "12", "True"}, {txtCaption.Text, txtCaption.Font.Size.ToString(), txtCaption.Font.Bold.ToString()})
     End Sub
 
     <Fact>
