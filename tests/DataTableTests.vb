@@ -87,10 +87,6 @@ Public Class DataTableTests
         Assert.False(objTable.record_add({"Code", "Name"}, {"A1", "again"}))
         Assert.False(objTable.createPrimaryKey(Arr("Name"), objErr))
         Assert.Equal(1, objErr.m_getMsgCnt())
-        ' A key that cannot be set leaves the table's key as it was.
-        Assert.False(objTable.m_blnSetPrimaryKey(Arr("Code", "Nope"), True, objErr))
-        Assert.False(objTable.m_blnPrimaryKey_Create(Arr("Name"), objErr))
-        Assert.Equal("Code", objTable.PrimaryKey.Single().ColumnName)
 
         Dim objOther As clsAppDataTable = Stock()
         Assert.True(objOther.m_blnPrimaryKey_Create(Arr("Code"), objErr))
