@@ -1273,11 +1273,8 @@ Public Class clsCmnString
         Dim strLines() As String = VB.Split(strSrc_P, vbCrLf)
         For intLine As Integer = 0 To VB.UBound(strLines)
             Call subSplitStringGl(strLines(intLine), strComment_P, rStrArr)
-            If VB.UBound(rStrArr) < 0 Then
-                Return ""
-            End If
-
-            ' Element 0 is the text before the first marker, already trimmed.
+            ' Element 0 is the text before the first marker, already trimmed; VB Split always
+            ' gives at least one element.
             strLines(intLine) = rStrArr(0)
         Next
         Return VB.Join(strLines, vbCrLf)
