@@ -1,5 +1,5 @@
 ''' <summary>
-''' The XML data set (L10) as a caller uses it: schema, rows, write, read back, per-table reads.
+''' The XML data set as a caller uses it: schema, rows, write, read back, per-table reads.
 ''' </summary>
 Public Class DataSetXmlTests
     Inherits ProgramTest

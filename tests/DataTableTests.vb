@@ -1,5 +1,5 @@
 ''' <summary>
-''' The data-table library (L4-L9): clsAppDataTable and its nested clsRowCompare, on tables that
+''' The data-table library: clsAppDataTable and its nested clsRowCompare, on tables that
 ''' the tests build.
 ''' </summary>
 Public Class DataTableTests
@@ -40,9 +40,9 @@ Public Class DataTableTests
         Return Codes(objTable.Rows.Cast(Of DataRow)())
     End Function
 
-    '---------------------------------------------------------------- L4 schema
+    '---------------------------------------------------------------- schema
     <Fact>
-    Public Sub L4_FieldsAreAppendedRenamedRetypedAndRemoved()
+    Public Sub FieldsAreAppendedRenamedRetypedAndRemoved()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Assert.Equal(10, objTable.Columns("Code").MaxLength)
@@ -63,7 +63,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L4_ClashingFieldsAreRefusedAndLeaveTheTableAlone()
+    Public Sub ClashingFieldsAreRefusedAndLeaveTheTableAlone()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
@@ -78,7 +78,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L4_KeysAreCreatedAndARepeatedKeyRefused()
+    Public Sub KeysAreCreatedAndARepeatedKeyRefused()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -100,7 +100,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L4_TablesAreMadeFromChosenFieldsOrTheSchema()
+    Public Sub TablesAreMadeFromChosenFieldsOrTheSchema()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -122,9 +122,9 @@ Public Class DataTableTests
         Assert.Equal(0, objErr.m_getMsgCnt())
     End Sub
 
-    '---------------------------------------------------------------- L5 queries
+    '---------------------------------------------------------------- queries
     <Fact>
-    Public Sub L5_RowsAreFoundByCondition()
+    Public Sub RowsAreFoundByCondition()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
@@ -145,7 +145,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L5_FiltersMatchAllForNoInputAndFailForUnknownFields()
+    Public Sub FiltersMatchAllForNoInputAndFailForUnknownFields()
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
 
@@ -158,7 +158,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L5_SubTablesCarryTheMatchingRowsAndColumns()
+    Public Sub SubTablesCarryTheMatchingRowsAndColumns()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -180,7 +180,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L5_RowsAreFoundByKeyAndPosition()
+    Public Sub RowsAreFoundByKeyAndPosition()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Assert.True(objTable.createPrimaryKey({"Code"}, objErr))
@@ -197,7 +197,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L5_MessagesAlreadyInTheBoxDoNotFailAGoodCall()
+    Public Sub MessagesAlreadyInTheBoxDoNotFailAGoodCall()
         Dim objErr As New clsMessageBox
         objErr.m_addMsg("earlier", "", "", "")
         Dim objTable As clsAppDataTable = Stock()
@@ -214,9 +214,9 @@ Public Class DataTableTests
         Assert.Equal(1, objErr.m_getMsgCnt())
     End Sub
 
-    '---------------------------------------------------------------- L6 edits
+    '---------------------------------------------------------------- edits
     <Fact>
-    Public Sub L6_RowsAreInsertedFromListsRowsAndCollections()
+    Public Sub RowsAreInsertedFromListsRowsAndCollections()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim objCopy As clsAppDataTable = Stock().objCreateDataTableSchema("Copy", objErr)
@@ -243,7 +243,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L6_RowsAreUpdatedByConditionAndByRow()
+    Public Sub RowsAreUpdatedByConditionAndByRow()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
@@ -266,7 +266,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L6_RowsAreDeletedAndRemoved()
+    Public Sub RowsAreDeletedAndRemoved()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
@@ -292,7 +292,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L6_RecordsAreAddedFromSharedFields()
+    Public Sub RecordsAreAddedFromSharedFields()
         Dim objTable As clsAppDataTable = Stock()
         Dim objNames As New clsAppDataTable("Names")
         objNames.appendField({"Name", "Code"}, {GetType(String), GetType(String)}, {20, 10})
@@ -314,9 +314,9 @@ Public Class DataTableTests
         Assert.Equal(5, objNames.Rows.Count)
     End Sub
 
-    '---------------------------------------------------------------- L7 sort and search
+    '---------------------------------------------------------------- sort and search
     <Fact>
-    Public Sub L7_RowComparersOrderByTheirKeysAndFlags()
+    Public Sub RowComparersOrderByTheirKeysAndFlags()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -344,7 +344,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L7_TablesAndRowsAreSorted()
+    Public Sub TablesAndRowsAreSorted()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -367,7 +367,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L7_BinarySearchFindsRowsInASortedArray()
+    Public Sub BinarySearchFindsRowsInASortedArray()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
         Dim objSorted As clsAppDataTable.clsRowCompare() = clsAppDataTable.clsRowCompare.createRowCompareArray(objTable, {"Name"}, True)
@@ -391,7 +391,7 @@ Public Class DataTableTests
         Assert.Null(clsAppDataTable.m_objBinarySearch(objFig, objSorted, intAt, objErr))
     End Sub
 
-    '---------------------------------------------------------------- L8 set operations
+    '---------------------------------------------------------------- set operations
     ''' <summary>Orders: OrderNo, Code, Count; B2 ordered twice, X0 unknown to Stock.</summary>
     Private Shared Function Orders() As clsAppDataTable
         Dim objTable As New clsAppDataTable("Orders")
@@ -403,7 +403,7 @@ Public Class DataTableTests
     End Function
 
     <Fact>
-    Public Sub L8_DuplicateRowsAreRemoved()
+    Public Sub DuplicateRowsAreRemoved()
         Dim objErr As New clsMessageBox
         Dim objNames As clsAppDataTable = Stock().objCreateTable_SelectField({"Name"}, "Names", objErr)
 
@@ -418,7 +418,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L8_MinusAndIntersectCompareOnTheGivenFields()
+    Public Sub MinusAndIntersectCompareOnTheGivenFields()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 
@@ -431,7 +431,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L8_TablesAreJoinedOnTheirKeys()
+    Public Sub TablesAreJoinedOnTheirKeys()
         Dim objTable As clsAppDataTable = Stock()
         Dim stcMain As New clsAppDataTable.STC_JOINT_TABLE_EX With {.m_strKeyField = {"Code"}, .m_strFltrFlds = {}, .m_strFltrVals = {}}
         Dim stcSub As New clsAppDataTable.STC_JOINT_TABLE_EX With {.m_strKeyField = {"Code"}, .m_strFltrFlds = {}, .m_strFltrVals = {}}
@@ -468,9 +468,9 @@ Public Class DataTableTests
         Assert.Equal(2, objTable.m_objGetJoinTableWEx(stcMainW, stcSubW, Orders(), True, "W2").Rows.Count)
     End Sub
 
-    '---------------------------------------------------------------- L9 cursor and columns
+    '---------------------------------------------------------------- cursor and columns
     <Fact>
-    Public Sub L9_CursorWalksTheRowsAndReadsTheCurrentOne()
+    Public Sub CursorWalksTheRowsAndReadsTheCurrentOne()
         Dim objTable As clsAppDataTable = Stock()
 
         Assert.True(objTable.read_first())
@@ -501,7 +501,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L9_ColumnsAreReadWhole()
+    Public Sub ColumnsAreReadWhole()
         Dim objTable As clsAppDataTable = Stock()
         Dim strErr As String = ""
 
@@ -522,7 +522,7 @@ Public Class DataTableTests
     End Sub
 
     <Fact>
-    Public Sub L9_CopiesAndClonesAreIndependent()
+    Public Sub CopiesAndClonesAreIndependent()
         Dim objErr As New clsMessageBox
         Dim objTable As clsAppDataTable = Stock()
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The common helper library (L11-L15): clsObjectArray, clsCmnString, clsCmnObject,
+''' The common helper library: clsObjectArray, clsCmnString, clsCmnObject,
 ''' clsCmnFunction and clsFileSystem, called as the forms and clsAppDataTable call them.
 ''' </summary>
 Public Class HelperTests
@@ -10,9 +10,9 @@ Public Class HelperTests
         Return objArr
     End Function
 
-    '---------------------------------------------------------------- L11 clsObjectArray
+    '---------------------------------------------------------------- clsObjectArray
     <Fact>
-    Public Sub L11_ArrayGrowsAndIsReadBack()
+    Public Sub ArrayGrowsAndIsReadBack()
         Dim objArr As New clsObjectArray(4, 1)
         objArr.m_subAdd("a")
         objArr.m_subAdd("b", 3)
@@ -42,7 +42,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L11_ItemsAreFoundRemovedAndReplaced()
+    Public Sub ItemsAreFoundRemovedAndReplaced()
         Dim objArr As clsObjectArray = Arr("apple", "banana", "cherry", "banana", "date", "fig")
 
         Assert.Equal(1, objArr.intFind("banana"))
@@ -70,7 +70,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L11_ArraysAreSortedTypedAndCompared()
+    Public Sub ArraysAreSortedTypedAndCompared()
         Dim objArr As clsObjectArray = Arr(5, 3, 9, 1)
         objArr.sort()
         Assert.Equal({1, 3, 5, 9}, objArr.getIntArray())
@@ -92,9 +92,9 @@ Public Class HelperTests
         Assert.True(New clsObjectArray().blnSameContents(New clsObjectArray()))
     End Sub
 
-    '---------------------------------------------------------------- L12 clsCmnString
+    '---------------------------------------------------------------- clsCmnString
     <Fact>
-    Public Sub L12_StringsAreSplitAndJoined()
+    Public Sub StringsAreSplitAndJoined()
         Dim objErr As New clsMessageBox
         Dim strParts As String() = Nothing
 
@@ -124,7 +124,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L12_StringSetsAreCombined()
+    Public Sub StringSetsAreCombined()
         Dim strDup As String() = {}
         Assert.Equal({"a", "b"}, clsCmnString.getSet_of_Unique({"b", "a", "b", "b"}, False, strDup))
         Assert.Equal({"b", "b"}, strDup)
@@ -136,7 +136,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L12_CharactersAreChecked()
+    Public Sub CharactersAreChecked()
         Assert.True(clsCmnString.blnIsNumericHalfString("1.5", True))
         Assert.False(clsCmnString.blnIsNumericHalfString("1.5", False))
         Assert.False(clsCmnString.blnIsNumericHalfString("-1", True))
@@ -159,7 +159,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L12_WidthsCommasPaddingAndDates()
+    Public Sub WidthsCommasPaddingAndDates()
         Assert.Equal(3, clsCmnString.intGetStrCountWide("AB漢字"))
         Assert.Equal("ABC1", clsCmnString.strCnvToHalfUpper(" ａｂｃ１　"))
         Assert.Equal("ＡＢ１", clsCmnString.strCnvToWide("AB1"))
@@ -176,9 +176,9 @@ Public Class HelperTests
         Assert.Equal("07:05:00", clsCmnString.varTimeFormat(7, 5, 0))
     End Sub
 
-    '---------------------------------------------------------------- L13 clsCmnObject
+    '---------------------------------------------------------------- clsCmnObject
     <Fact>
-    Public Sub L13_TypesAreCheckedStrictlyAndLoosely()
+    Public Sub TypesAreCheckedStrictlyAndLoosely()
         Assert.True(clsCmnObject.m_blnInteger_Strict(1))
         Assert.False(clsCmnObject.m_blnInteger_Strict(1L))
         Assert.True(clsCmnObject.m_blnString_Strict("1"))
@@ -203,7 +203,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L13_ValuesAreReadWithDefaults()
+    Public Sub ValuesAreReadWithDefaults()
         Assert.Equal(12, clsCmnObject.m_intGetInteger(" 12 ", -1))
         Assert.Equal(-1, clsCmnObject.m_intGetInteger("abc", -1))
         Assert.Equal(1.5, clsCmnObject.m_dblGetDouble("1.5", 0))
@@ -229,7 +229,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L13_ColoursMinMaxWidthsAndSplits()
+    Public Sub ColoursMinMaxWidthsAndSplits()
         Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb(), clsCmnObject.m_objGetColor(",255,255,0").ToArgb())
         Assert.Equal(Color.Empty, clsCmnObject.m_objGetColor(",255,256,0"))
         Assert.Equal(Color.FromArgb(1, 2, 3).ToArgb(), clsCmnObject.getColor(New Object() {1, 2, 3}).ToArgb())
@@ -256,9 +256,9 @@ Public Class HelperTests
         Assert.False(clsCmnObject.blnEqualSplit_as_String("a,b,c", "a,b", ","))
     End Sub
 
-    '---------------------------------------------------------------- L14 clsCmnFunction
+    '---------------------------------------------------------------- clsCmnFunction
     <Fact>
-    Public Sub L14_FractionsDatesAndSwaps()
+    Public Sub FractionsDatesAndSwaps()
         Assert.Equal(1.5, clsCmnFunction.dblFromFraction("1 1/2"))
         Assert.Equal(0.75, clsCmnFunction.dblFromFraction("3/4"))
         Assert.Equal({-0.75, -1.5}, {clsCmnFunction.dblFromFraction("-3/4"), clsCmnFunction.dblFromFraction("-1 1/2")})
@@ -279,7 +279,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L14_ArraysAreShiftedSortedAndSearched()
+    Public Sub ArraysAreShiftedSortedAndSearched()
         Dim objArr As Object() = {"a", "b", "c", "d", "e"}
         clsCmnFunction.ArrayShift(objArr, 0, 2, 1)
         Assert.Equal(New Object() {"a", "a", "b", "c", "e"}, objArr)
@@ -311,7 +311,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L14_ProcessesAreRunAndFound()
+    Public Sub ProcessesAreRunAndFound()
         Dim intId As Integer = 0
         Assert.True(clsCmnFunction.execProcess("/bin/sh", "-c ""exit 3""", "", AppWinStyle.Hide, True, intId))
         Assert.True(intId > 0)
@@ -330,10 +330,10 @@ Public Class HelperTests
         Assert.Equal(Microsoft.VisualBasic.Interaction.Command(), String.Join(" ", clsCmnFunction.GetCommandLineArgs()))
     End Sub
 
-    '---------------------------------------------------------------- L15 clsFileSystem
+    '---------------------------------------------------------------- clsFileSystem
     ''' <summary>Paths are built with backslashes, as the program builds them (MONO_IOMAP=all).</summary>
     <Fact>
-    Public Sub L15_FoldersAndFilesAreCreatedCopiedAndDeleted()
+    Public Sub FoldersAndFilesAreCreatedCopiedAndDeleted()
         Dim objFs As New clsFileSystem
         Dim strRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "vcp-fs-" & IO.Path.GetRandomFileName())
         Try
@@ -360,7 +360,7 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub L15_PathsAreTakenApartAndResolved()
+    Public Sub PathsAreTakenApartAndResolved()
         Dim objFs As New clsFileSystem
         Dim objErr As New clsMessageBox
         Dim strRoot As String = IO.Path.Combine(IO.Path.GetTempPath(), "vcp-fs-" & IO.Path.GetRandomFileName())

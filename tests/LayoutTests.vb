@@ -1,5 +1,5 @@
 ''' <summary>
-''' The grid layout (L2, clsDynamicDesign) and the control and form helpers (L16, clsCmnControl).
+''' The grid layout (clsDynamicDesign) and the control and form helpers (clsCmnControl).
 ''' </summary>
 Public Class LayoutTests
     Inherits ProgramTest

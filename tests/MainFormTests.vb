@@ -1,5 +1,5 @@
 ''' <summary>
-''' The main window's jobs (P1-P7, P12), driven as a user drives frmMain: text boxes, radio buttons
+''' The main window's jobs, driven as a user drives frmMain: text boxes, radio buttons
 ''' and button clicks.
 ''' </summary>
 Public Class MainFormTests
@@ -23,7 +23,7 @@ Public Class MainFormTests
     End Function
 
     <Fact>
-    Public Sub P1_StartShowsEditionLayoutAndCapsMaxima()
+    Public Sub StartShowsEditionLayoutAndCapsMaxima()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         Assert.EndsWith("（動作確認版）", objForm.Text)
@@ -45,7 +45,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P2_BodyPriceFillsEveryBox()
+    Public Sub BodyPriceFillsEveryBox()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         ' Share 1200 at 5% tax, 15% commission, fee 420 and buyer fee 100:
@@ -63,7 +63,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P2_CommissionReadsTheAddOnSettings()
+    Public Sub CommissionReadsTheAddOnSettings()
         clsVCPComm.m_intCommAdd_Pro = 40
         clsVCPComm.m_intCommAdd_Sha = 20
         Dim objForm As frmMain = ShowForm(Of frmMain)()
@@ -76,7 +76,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P3_PayoutGivesBackItsBodyPrice()
+    Public Sub PayoutGivesBackItsBodyPrice()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         Calculate(objForm, "radReceive_Author", "txtReceive_Author", "651")
@@ -87,7 +87,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P4_BuyerTotalGivesBackItsBodyPrice()
+    Public Sub BuyerTotalGivesBackItsBodyPrice()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         Calculate(objForm, "radReceive_User", "txtTotal_User", "1365")
@@ -103,7 +103,7 @@ Public Class MainFormTests
     <InlineData("radReceive_Author", "txtReceive_Author", "5", "円以下でなければなりません")>
     <InlineData("radReceive_User", "txtTotal_User", "x", "には整数を入力してください")>
     <InlineData("radReceive_User", "txtTotal_User", "9999", "円以下でなければなりません")>
-    Public Sub P5_InputErrorsShowTheDialog(ByVal strRadio As String, ByVal strBox As String, ByVal strValue As String, ByVal strMessage As String)
+    Public Sub InputErrorsShowTheDialog(ByVal strRadio As String, ByVal strBox As String, ByVal strValue As String, ByVal strMessage As String)
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         Dim objDriver As DialogDriver = Calculate(objForm, strRadio, strBox, strValue)
@@ -115,7 +115,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P6_OnlyTheChosenModesBoxIsEditable()
+    Public Sub OnlyTheChosenModesBoxIsEditable()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
         Dim objModes As New Dictionary(Of String, String) From {
             {"radBodyPrice", "txtBodyPrice"}, {"radReceive_Author", "txtReceive_Author"}, {"radReceive_User", "txtTotal_User"}}
@@ -130,7 +130,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P7_CloseAsksAndCancelKeepsTheWindow()
+    Public Sub CloseAsksAndCancelKeepsTheWindow()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
 
         Using objDriver As New DialogDriver(Function(f) f.m_ButtonCANCEL)
@@ -155,7 +155,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub P12_ClickedButtonIsColouredAndOthersRestored()
+    Public Sub ClickedButtonIsColouredAndOthersRestored()
         Dim objForm As frmMain = ShowForm(Of frmMain)()
         Dim btnCalc As Button = Ctl(Of Button)(objForm, "btnCalc")
         Dim btnClose As Button = Ctl(Of Button)(objForm, "btnClose")
@@ -173,7 +173,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub L3_MoneyArithmeticRoundsAsTheCalculationsExpect()
+    Public Sub MoneyArithmeticRoundsAsTheCalculationsExpect()
         Assert.Equal(18.0, New clsAppDouble(17.5).m_dblRound45(0))
         Assert.Equal(17.0, New clsAppDouble(17.49).m_dblRound45(0))
         Assert.Equal(-2.35, New clsAppDouble(-2.345).m_dblRound45(2))

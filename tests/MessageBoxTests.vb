@@ -1,5 +1,5 @@
 ''' <summary>
-''' The message dialog (L1): clsMessageBox queues messages and shows them in frmMsgBox.
+''' The message dialog: clsMessageBox queues messages and shows them in frmMsgBox.
 ''' </summary>
 Public Class MessageBoxTests
     Inherits ProgramTest

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Windows follow their size (P11): clsFormResize_Std rescales every control and font from the
+''' Windows follow their size: clsFormResize_Std rescales every control and font from the
 ''' laid-out baseline.
 ''' </summary>
 Public Class ResizeTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The settings screen and the settings file (P1 read back, P8, P9): frmMastMaint shows and saves
+''' The settings screen and the settings file: frmMastMaint shows and saves
 ''' clsVCPComm through clsPropertyTable, and the next start reads the file back.
 ''' </summary>
 Public Class SettingsTests
@@ -18,7 +18,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub P8_SettingsScreenShowsTheCurrentValues()
+    Public Sub SettingsScreenShowsTheCurrentValues()
         Dim objForm As frmMastMaint = OpenSettings()
 
         Assert.EndsWith("（動作確認版）", objForm.Text)
@@ -40,7 +40,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub P9_SaveWritesTheFileAndTheNextStartReadsItBack()
+    Public Sub SaveWritesTheFileAndTheNextStartReadsItBack()
         Dim objForm As frmMastMaint = OpenSettings()
         SetText(objForm, "txtConsuTax_Rate", "8", "txtCommiAdd_Pro", "50", "txtBodyPrice_Sha_To", "9000",
                 "txtBnkAmoun1_To", "1000", "txtBnkAmoun2_To", "2000", "txtBnkTrans2", "500")
@@ -85,7 +85,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub P9_InvalidInputCollectsEveryMessageInOneDialogAndSavesNothing()
+    Public Sub InvalidInputCollectsEveryMessageInOneDialogAndSavesNothing()
         Dim objForm As frmMastMaint = OpenSettings()
         SetText(objForm, "txtBodyPrice_Pro_Fr", "", "txtBodyPrice_Sha_Fr", "0", "txtConsuTax_Rate", "abc",
                 "txtCommiRate_Pro", "-1", "txtCommiAdd_Sha", "-5", "txtBnkTrans3", "x",
@@ -109,7 +109,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub P1_FileWithoutATableShowsTheDialogAndKeepsTheDefaults()
+    Public Sub FileWithoutATableShowsTheDialogAndKeepsTheDefaults()
         Assert.True(New clsPropertyTable().m_blnReadXML(), "no file: the defaults stand silently")
 
         clsVCPComm.m_dblConsuTax_Rate = 0.08

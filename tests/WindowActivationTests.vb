@@ -1,5 +1,5 @@
 ''' <summary>
-''' Reopening a window brings the open one forward (P10), through the program's user32 calls.
+''' Reopening a window brings the open one forward, through the program's user32 calls.
 ''' </summary>
 Public Class WindowActivationTests
     Inherits ProgramTest
