@@ -878,12 +878,12 @@ Public Class clsAppDataSet_XML
                 m_objComponent.Dispose()
             End If
             ' release unmanaged resources
-            clearMemnbers()
+            clearMembers()
         End If
         m_blnDisposed = True
     End Sub
 
-    Private Sub clearMemnbers()
+    Private Sub clearMembers()
         ' clear members
         If Not (m_blnClearedMembers) Then
             m_blnClearedMembers = True

@@ -375,7 +375,7 @@ Partial Public Class clsAppDataTable
     ' private variables
     '****************************
 	
-	Private Sub clearMemnbers()
+	Private Sub clearMembers()
 		If Not m_blnClearedMembers Then
 			m_blnClearedMembers = True
 		End If
@@ -392,7 +392,7 @@ Partial Public Class clsAppDataTable
 			If blnDisposing Then
 				m_objComponent.Dispose()
 			End If
-			Me.clearMemnbers()
+			Me.clearMembers()
 		End If
 		m_blnDisposed = True
 	End Sub

@@ -248,22 +248,22 @@ Public Class clsCmnFunction
     'Return       : intRetFr, intRetTo, intIdxLow, intIdxUpp
     'Description  : ２分探索で該当の値が見つかった場合に、同じ値が存在する要素番号の最小、最大を返却する
     Public Shared Function blnBSearch(obj As Object, objArr() As Object, intIdxFr As Integer, intIdxTo As Integer, ByRef intRetFr As Integer, ByRef intRetTo As Integer, ByRef intIdxLow As Integer, ByRef intIdxUpp As Integer) As Boolean
-        Dim intFOuOd As Integer
+        Dim intFoundOrder As Integer
         Dim intT As Integer
         Dim intLo As Integer
 
         ' 全体でひとつも該当の値がない場合には処理しない
-        intFOuOd = -1
-        If blnBSearch(obj, objArr, intIdxFr, intIdxTo, intIdxLow, intIdxUpp, intFOuOd) = False Then
+        intFoundOrder = -1
+        If blnBSearch(obj, objArr, intIdxFr, intIdxTo, intIdxLow, intIdxUpp, intFoundOrder) = False Then
             Return False
         End If
 
         ' 該当値が見つかった場合
-        intRetFr = intFOuOd
-        intRetTo = intFOuOd
+        intRetFr = intFoundOrder
+        intRetTo = intFoundOrder
 
         ' 該当値が存在するレンジを返却する
-        intLo = intFOuOd - 1
+        intLo = intFoundOrder - 1
         ' Each pass re-searches the shrinking left part intIdxFr..intLo. It stops once intLo drops
         ' below the first copy of obj, so the last hit left in intRetFr is the lowest matching
         ' index. Copies of obj must be adjacent, i.e. the array sorted. Example: {1,2,2,2,3} with
@@ -272,7 +272,7 @@ Public Class clsCmnFunction
             intLo = intLo - 1
         Loop
 
-        intT = intFOuOd + 1
+        intT = intFoundOrder + 1
         ' Mirror of the left side: intT moves right one step at a time until intT..intIdxTo no
         ' longer holds obj, leaving intRetTo at the highest match. Each step is a full binary
         ' search, so k copies cost about k searches.
@@ -357,27 +357,27 @@ Public Class clsCmnFunction
     End Function
 
     Public Shared Function blnBSearch(obj As Object, objArr() As Object, ByRef intRetFr As Integer, ByRef intRetTo As Integer) As Boolean
-        Dim intFOuOd As Integer
+        Dim intFoundOrder As Integer
         Dim intT As Integer
         Dim intLo As Integer
 
         ' 全体でひとつも該当の値がない場合には処理しない
-        intFOuOd = -1
-        If blnBSearch(obj, objArr, intFOuOd) = False Then
+        intFoundOrder = -1
+        If blnBSearch(obj, objArr, intFoundOrder) = False Then
             Return False
         End If
 
         ' 該当値が見つかった場合
-        intRetFr = intFOuOd
-        intRetTo = intFOuOd
+        intRetFr = intFoundOrder
+        intRetTo = intFoundOrder
 
         ' 該当値が存在するレンジを返却する
-        intLo = intFOuOd - 1
+        intLo = intFoundOrder - 1
         Do While blnBSearch(obj, objArr, 0, intLo, intRetFr)     ' 左サイド
             intLo = intLo - 1
         Loop
 
-        intT = intFOuOd + 1
+        intT = intFoundOrder + 1
         Do While blnBSearch(obj, objArr, intT, objArr.Length - 1, intRetTo)   ' 右サイド
             intT = intT + 1
         Loop

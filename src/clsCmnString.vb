@@ -1241,16 +1241,16 @@ Public Class clsCmnString
             ) As String
 
         Dim strPrm1 As String
-        Dim intPAddCount As Integer
+        Dim intPadCount As Integer
 
-        intPAddCount = intPrmLen - Len(strPrmBase)
+        intPadCount = intPrmLen - Len(strPrmBase)
         ' A base already at or over intPrmLen comes back unchanged, never cut.
-        If intPAddCount <= 0 Then
+        If intPadCount <= 0 Then
             strPrm1 = ""
         Else
             ' CChar uses only the first character of strPrmChar. Example: "12" padded in front to
             ' 5 with "0" gives "00012".
-            strPrm1 = New String(CChar(strPrmChar), intPAddCount)
+            strPrm1 = New String(CChar(strPrmChar), intPadCount)
         End If
 
         If blnPrmFore Then

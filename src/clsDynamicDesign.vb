@@ -489,7 +489,7 @@ Partial Public Class clsDynamicDesign
 
     End Sub
 
-    Private Sub clearMemnbers()
+    Private Sub clearMembers()
 
         If Not m_blnClearedMembers Then
             m_blnClearedMembers = True
@@ -510,7 +510,7 @@ Partial Public Class clsDynamicDesign
             If blnDisposing Then
                 m_objComponent.Dispose()
             End If
-            Call clearMemnbers()
+            Call clearMembers()
         End If
         m_blnDisposed = True
     End Sub
